@@ -177,7 +177,7 @@ Public Class RPmp4barpio
             XFPLOT = 10.0
             YFPLOT = 5.0
             '
-            X0APLOT = XFPLOT - XSPLOT
+            X0APLOT = XFPLOT - XSPLOT + 2
             NXPLOT = 4
             NYPLOT = 4
             NVXPLOT = 1
@@ -267,7 +267,7 @@ Public Class RPmp4barpio
             XFPLOT = 10.0
             YFPLOT = 5.0
             '
-            X0APLOT = XFPLOT - XSPLOT
+            X0APLOT = XFPLOT - XSPLOT + 2
             NXPLOT = 4
             NYPLOT = 4
             NVXPLOT = 1

@@ -180,7 +180,7 @@ Public Class RPmp6barpo
         XFPLOT = 10
         YFPLOT = 8
         NXPLOT = 4
-        NYPLOT = 4
+        NYPLOT = 5
         NVXPLOT = 1
         NVYPLOT = 1
         NDXPLOT = 0

@@ -12,7 +12,6 @@ Partial Module Module1
     Public Sub PNUMCHK()
         Dim absValue As Double
         Dim exponent, diff, k As Integer
-        ' P_DVV of zero gives an infinite or undefined Double here, not an error.
         If P_NCA = 1 Then P_NUMBER = P_NUMBER / P_DVV
         absValue = Math.Abs(P_NUMBER)
         If absValue < 0.00000001 Then

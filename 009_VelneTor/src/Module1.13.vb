@@ -113,7 +113,7 @@ Partial Module Module1
                 If ZURE Then
                     ' Steps back by the previous advance so the shifted character sits beside the
                     ' one before it.
-                    If JPN Then PY = PY + SPCJ Else : PY = PY + SPC
+                    If JPN Then PY = PY + SPCJ Else PY = PY + SPC
                     TPY = Int(PY)
                     Dim WI, WJ, WK, WZ As Object
                     WZ = graph.MeasureString(MOJI, BFONT)
@@ -129,7 +129,7 @@ Partial Module Module1
                 End If
             End If
             If MOJI = "^" Then
-                If SPACES Then ZURE = True : SUP = False : SUB1 = False Else : SPACES = True : ZURE = False : SUP = True : SUB1 = False
+                If SPACES Then ZURE = True : SUP = False : SUB1 = False Else SPACES = True : ZURE = False : SUP = True : SUB1 = False
             End If
             If MOJI = "_" Then ZURE = False : SUP = False : SUB1 = True
             If MOJI = "@" Then

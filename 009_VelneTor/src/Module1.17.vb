@@ -45,6 +45,7 @@ Partial Module Module1
             PENTHICK = NUMTLEGEND(i)
             ' Must run after NUMPEN and PENTHICK are set and before P_PKIND or P_BCOLOR are used.
             P_PSELECTION()
+            P_BSELECTION()
 
             ' An LMTYPE matching no branch leaves the row with only its label.
             If LMTYPE(i) = "SLINE" Then

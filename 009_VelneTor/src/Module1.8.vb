@@ -56,8 +56,8 @@ Partial Module Module1
         For I = 1 To NDPLOT
             XX = Int((XPLOT(I) - XMINPLOT) * P_XRA * P_SCF + P_XS)
             YY = Int(P_H - (YPLOT(I) - YMINPLOT) * P_YRA * P_SCF - P_YS)
-            graph.FillEllipse(Brushes.White, XX - 5, YY - 5, 20, 20)
-            graph.DrawEllipse(P_PKIND, XX - 5, YY - 5, 20, 20)
+            graph.FillEllipse(Brushes.White, XX - 10, YY - 10, 20, 20)
+            graph.DrawEllipse(P_PKIND, XX - 10, YY - 10, 20, 20)
         Next I
 
     End Sub

@@ -46,6 +46,25 @@ Partial Module Module1
     End Sub
 
     ''' <summary>
+    ''' Fills the polygon XPOLYGON, YPOLYGON(1 to NDPOLYGON) with the NUMPOLYGON colour and outlines
+    ''' it with the NUMPEN pen.
+    ''' </summary>
+    Public Sub POLYGONPLOT(ByVal graph)
+        P_PSELECTION()
+        P_BPSELECTION()
+        Dim I As Integer
+        Dim ppt(NDPOLYGON - 1) As Point
+
+        For I = 1 To NDPOLYGON
+            ppt(I - 1) = New Point(Int((XPOLYGON(I) - XMINPLOT) * P_XRA * P_SCF + P_XS),
+                                   Int(P_H - ((YPOLYGON(I) - YMINPLOT) * P_YRA * P_SCF) - P_YS))
+        Next I
+
+        graph.FillPolygon(P_BCOLOR, ppt)
+        graph.DrawPolygon(P_PKIND, ppt)
+    End Sub
+
+    ''' <summary>
     ''' Joins the projected points with a solid polyline. XPLOT, YPLOT and ZPLOT must hold index 1
     ''' even when NDPLOT is 0.
     ''' </summary>

@@ -1,4 +1,4 @@
-Partial Module Module1
+Public Partial Module Module1
 
 #Region "Variables"
 
@@ -99,7 +99,7 @@ Partial Module Module1
     Public PYSYMBOL As Double
     Public SYMBOL As String
     Public P_NUMBER As Double
-    Public P_DVV As Integer
+    Public P_DVV As Double
     Public P_NCA As Integer
     Public P_NDC As Integer
     Public P_LNM As Integer
