@@ -1,0 +1,77 @@
+Imports System.IO
+
+''' <summary>
+''' What every program does alike: its start, and saving and printing the shown page.
+''' </summary>
+Public Class ProgramTests
+    <Theory>
+    <InlineData(GetType(RPmTheoJansen.RPmTheoJansen), "Run Trajectory NextP PrevP MovieSL MovieDL MovieQL Relative Walking SaveG PrintG")>
+    <InlineData(GetType(RPmp4barpio.RPmp4barpio), "Run NextP PrevP SaveG PrintG")>
+    <InlineData(GetType(RPfk2r.RPfk2r), "Run NextP PrevP SaveG PrintG")>
+    <InlineData(GetType(RPmquadleg.RPmquadleg), "Run Trajectory NextP PrevP Movie2L Movie4L SaveG PrintG")>
+    <InlineData(GetType(TorvaLio3Dch.TorvaLio3Dch), "Run NextP PrevP SaveG PrintG")>
+    <InlineData(GetType(RCamcurve.RCamcurve), "Run NextP PrevP SaveG PrintG")>
+    <InlineData(GetType(RPmp6barpo.RPmp6barpo), "Run NextP PrevP SaveG PrintG")>
+    Sub Start_shows_the_form_with_its_buttons(form As Type, buttons As String)
+        Dim shown As Form = Nothing
+        Dim names As String() = Nothing
+        Dim t As New Timer With {.Interval = 500}
+        AddHandler t.Tick,
+            Sub()
+                t.Stop()
+                shown = Application.OpenForms.Cast(Of Form)().First(Function(o) o.GetType() Is form)
+                names = shown.Controls.OfType(Of Button)().Where(Function(b) b.Visible).Select(Function(b) b.Name).ToArray()
+                shown.Close()
+            End Sub
+        t.Start()
+        form.Assembly.EntryPoint.Invoke(Nothing, {New String() {}})
+        Assert.NotNull(shown)
+        Assert.Equal(buttons.Split(" "c).OrderBy(Function(n) n), names.OrderBy(Function(n) n))
+    End Sub
+
+    <Theory>
+    <MemberData(NameOf(Forms))>
+    Sub SaveG_writes_the_shown_page_as_BMP(form As Type)
+        Dim f = Open(form)
+        Click(f, "Run")
+        Dim file = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString() & ".bmp")
+        Assert.Equal("Saved in " & file, ClickThrough(f, "SaveG", "Save", file))
+        Dim shown As New MemoryStream()
+        Page(f).Save(shown, Imaging.ImageFormat.Bmp)
+        Assert.Equal(shown.ToArray(), IO.File.ReadAllBytes(file))
+        f.Close()
+        IO.File.Delete(file)
+    End Sub
+
+    <Theory>
+    <MemberData(NameOf(Forms))>
+    Sub SaveG_cancelled_writes_nothing(form As Type)
+        Dim f = Open(form)
+        Click(f, "Run")
+        Dim file = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString() & ".bmp")
+        Assert.Null(ClickThrough(f, "SaveG", "Cancel", file))
+        Assert.False(IO.File.Exists(file))
+        f.Close()
+    End Sub
+
+    <Theory>
+    <MemberData(NameOf(Forms))>
+    Sub PrintG_prints_the_shown_page(form As Type)
+        Dim f = Open(form)
+        Click(f, "Run")
+        Dim printed = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
+        Dim before = If(Directory.Exists(printed), Directory.GetFiles(printed, "*.pdf"), {})
+        ClickThrough(f, "PrintG", "OK")
+        f.Close()
+        For i = 1 To 60
+            If Directory.Exists(printed) AndAlso Directory.GetFiles(printed, "*.pdf").Except(before).Any(Function(p) New FileInfo(p).Length > 0) Then Return
+            Threading.Thread.Sleep(500)
+        Next
+        Assert.Fail("no printed page arrived in " & printed)
+    End Sub
+
+    Public Shared Function Forms() As IEnumerable(Of Object())
+        Return {GetType(RPmTheoJansen.RPmTheoJansen), GetType(RPmp4barpio.RPmp4barpio), GetType(RPfk2r.RPfk2r), GetType(RPmquadleg.RPmquadleg),
+                GetType(TorvaLio3Dch.TorvaLio3Dch), GetType(RCamcurve.RCamcurve), GetType(RPmp6barpo.RPmp6barpo)}.Select(Function(t) New Object() {t})
+    End Function
+End Class
