@@ -9,7 +9,7 @@ Public Class RCamcurveTests
     ''' <summary>
     ''' Each of S, V, A, J passes through its record's value at T = 0.25, 0.5 and 0.75.
     ''' </summary>
-    Sub Curves_stand_where_the_data_says(page As Bitmap)
+    Private Sub Curves_stand_where_the_data_says(page As Bitmap)
         Dim d = Data(Form, "CAMCURVE.DAT")
         For Each row In {251, 501, 751}
             For k = 0 To 3

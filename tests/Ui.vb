@@ -58,6 +58,13 @@ Module Ui
     End Function
 
     ''' <summary>
+    ''' True when p is the white centre of an open joint ring of colour c, as CPLOT draws it.
+    ''' </summary>
+    Function Ring(bmp As Bitmap, p As Point, c As Color) As Boolean
+        Return Near(bmp, p, Color.White, 0) AndAlso Near(bmp, p, c, 6)
+    End Function
+
+    ''' <summary>
     ''' Clicks a button whose job opens modal dialogs, answering each from a timer that fires in
     ''' its modal loop: the empty file-name box gets path and the button named press is clicked;
     ''' a message box is closed and its text returned.
@@ -105,4 +112,37 @@ Class Frame
     Function At(x As Double, y As Double) As Point
         Return New Point(Int(((x - XMIN) / (XMAX - XMIN) * XF + X0) * 38), Int(684 - ((y - YMIN) / (YMAX - YMIN) * YF + Y0) * 38))
     End Function
+End Class
+
+''' <summary>
+''' The records of a program's data file: header numbers, then rows of width numbers each.
+''' </summary>
+Class Records
+    ReadOnly D As Double(), Header, Width As Integer
+
+    Sub New(form As Type, file As String, header As Integer, width As Integer)
+        D = Data(form, file) : Me.Header = header : Me.Width = width
+    End Sub
+
+    ''' <summary>
+    ''' Field k (from 0) of row (from 1).
+    ''' </summary>
+    Default ReadOnly Property Item(row As Integer, k As Integer) As Double
+        Get
+            Return D(Header + (row - 1) * Width + k)
+        End Get
+    End Property
+
+    Function Head(k As Integer) As Double
+        Return D(k)
+    End Function
+
+    ''' <summary>
+    ''' Asserts that field k, drawn against field 0 on the frame, passes each row's point in c.
+    ''' </summary>
+    Sub Curve(page As Bitmap, f As Frame, k As Integer, c As Color, ParamArray rows() As Integer)
+        For Each row In rows
+            Assert.True(Near(page, f.At(Item(row, 0), Item(row, k)), c), $"field {k} at row {row} in {c.Name}")
+        Next
+    End Sub
 End Class
