@@ -3,6 +3,7 @@
 ''' scale routine, then the routine under test.
 ''' </summary>
 Public Class Module1Tests
+    Implements IDisposable
     ReadOnly Bmp As New Bitmap(1200, 800)
     ReadOnly G As Graphics = Graphics.FromImage(Bmp)
     ReadOnly Plain As New Frame(2, 2, 10, 6, 0, 10, 0, 6)
@@ -10,6 +11,14 @@ Public Class Module1Tests
     Sub New()
         PLOTS(G)
         SetFrame(2, 2, 10, 6, 5, 3, 0, 10, 0, 6)
+    End Sub
+
+    ''' <summary>
+    ''' Ends the drawing as the forms' P_RELEASE does, so that their Run works again.
+    ''' </summary>
+    Sub Dispose() Implements IDisposable.Dispose
+        G.Dispose()
+        graphIsCreated = True
     End Sub
 
     Sub SetFrame(x0 As Double, y0 As Double, xf As Double, yf As Double, nx As Integer, ny As Integer,
