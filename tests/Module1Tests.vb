@@ -143,8 +143,6 @@ Public Class Module1Tests
 
     <Fact>
     Sub Dashed_and_chain_lines_repeat_their_patterns()
-        PSCALE()
-        NUMPEN = 2
         For Each kind In {1, 2, 3}
             PLOTS(G) : PSCALE() : NUMPEN = 2
             NDPLOT = 401

@@ -3,6 +3,7 @@
 ''' </summary>
 Public Class RCamcurveTests
     ReadOnly Form As Type = GetType(RCamcurve.RCamcurve)
+    ReadOnly Cam As New Records(Form, "CAMCURVE.DAT", 0, 5)
     ReadOnly Charts As Frame() = {New Frame(2, 12, 12, 4, 0, 1, 0, 1), New Frame(2, 6.8, 12, 4, 0, 1, 0, 4),
                                   New Frame(2, 1.6, 12, 4, 0, 1, -10, 10), New Frame(2, -3.6, 12, 4, 0, 1, -100, 100)}
 
@@ -10,11 +11,8 @@ Public Class RCamcurveTests
     ''' Each of S, V, A, J passes through its record's value at T = 0.25, 0.5 and 0.75.
     ''' </summary>
     Private Sub Curves_stand_where_the_data_says(page As Bitmap)
-        Dim d = Data(Form, "CAMCURVE.DAT")
-        For Each row In {251, 501, 751}
-            For k = 0 To 3
-                Assert.True(Near(page, Charts(k).At(d((row - 1) * 5), d((row - 1) * 5 + 1 + k)), Color.Red), $"curve {k} at row {row}")
-            Next
+        For k = 0 To 3
+            Cam.Curve(page, Charts(k), 1 + k, Color.Red, 251, 501, 751)
         Next
     End Sub
 

@@ -16,10 +16,15 @@ Public Class RPmTheoJansenTests
     End Function
 
     ''' <summary>
-    ''' The foot's X of a row, wrapped into 1..360 as the form takes it for the shifted legs.
+    ''' The foot's X or Y (field 1 or 4) of a row, wrapped into 1..360 as the form takes it for
+    ''' the shifted legs.
     ''' </summary>
+    Private Function FootAt(row As Integer, k As Integer) As Double
+        Return Foot(If(row > 360, row - 360, row), k)
+    End Function
+
     Private Function XA(row As Integer) As Double
-        Return Foot(If(row > 360, row - 360, row), 1)
+        Return FootAt(row, 1)
     End Function
 
     <Fact>
@@ -107,7 +112,7 @@ Public Class RPmTheoJansenTests
         Click(f, "Run", "Walking")
         For Each row In {1, 61, 121}
             ' Feet 0 and 1 carry the body in the first half cycle; the body turns them level.
-            Dim x0 = -XA(row), y0 = Foot(row, 4), x1 = XA(542 - row), y1 = Foot(If(542 - row > 360, 182 - row, 542 - row), 4)
+            Dim x0 = -XA(row), y0 = Foot(row, 4), x1 = XA(542 - row), y1 = FootAt(542 - row, 4)
             Dim phi = -Math.Atan((y0 - y1) / (x0 - x1))
             Assert.True(Near(Page(f), New Frame(2, -2.5, 10, 5, 0, 360, -1, 1).At(row - 1, phi * 180 / Math.PI), Color.Blue))
             Dim spread = Math.Cos(phi) * (x0 - x1) - Math.Sin(phi) * (y0 - y1)
