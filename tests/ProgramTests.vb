@@ -31,27 +31,18 @@ Public Class ProgramTests
 
     <Theory>
     <MemberData(NameOf(Forms))>
-    Sub SaveG_writes_the_shown_page_as_BMP(form As Type)
+    Sub SaveG_writes_the_shown_page_as_BMP_and_nothing_when_cancelled(form As Type)
         Dim f = Open(form)
         Click(f, "Run")
         Dim file = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString() & ".bmp")
+        Assert.Null(ClickThrough(f, "SaveG", "Cancel", file))
+        Assert.False(IO.File.Exists(file))
         Assert.Equal("Saved in " & file, ClickThrough(f, "SaveG", "Save", file))
         Dim shown As New MemoryStream()
         Page(f).Save(shown, Imaging.ImageFormat.Bmp)
         Assert.Equal(shown.ToArray(), IO.File.ReadAllBytes(file))
         f.Close()
         IO.File.Delete(file)
-    End Sub
-
-    <Theory>
-    <MemberData(NameOf(Forms))>
-    Sub SaveG_cancelled_writes_nothing(form As Type)
-        Dim f = Open(form)
-        Click(f, "Run")
-        Dim file = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString() & ".bmp")
-        Assert.Null(ClickThrough(f, "SaveG", "Cancel", file))
-        Assert.False(IO.File.Exists(file))
-        f.Close()
     End Sub
 
     <Theory>
