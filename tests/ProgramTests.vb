@@ -61,6 +61,29 @@ Public Class ProgramTests
         Assert.Fail("no printed page arrived in " & printed)
     End Sub
 
+    ''' <summary>
+    ''' Run fails on a short data file; with the whole file back, Run draws its page again.
+    ''' </summary>
+    <Theory>
+    <InlineData(GetType(RPmTheoJansen.RPmTheoJansen), "PMTHEOJANSEN.DAT")>
+    <InlineData(GetType(RPmquadleg.RPmquadleg), "PMQUADLEG.DAT")>
+    <InlineData(GetType(TorvaLio3Dch.TorvaLio3Dch), "LORLEDEX3DCH.DAT")>
+    <InlineData(GetType(RCamcurve.RCamcurve), "CAMCURVE.DAT")>
+    <InlineData(GetType(RPmp6barpo.RPmp6barpo), "PMP6BARPO.DAT")>
+    Sub Run_works_again_after_a_short_data_file(form As Type, file As String)
+        Dim f = Open(form)
+        Dim home = Environment.CurrentDirectory
+        Dim cut = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString())
+        IO.File.WriteAllLines(Path.Combine(Directory.CreateDirectory(cut).FullName, file), IO.File.ReadLines(Path.Combine(Folder(form), "src", file)).Take(4))
+        Environment.CurrentDirectory = Directory.CreateDirectory(Path.Combine(cut, "a/b/c")).FullName
+        Assert.ThrowsAny(Of Exception)(Sub() Click(f, "Run"))
+        Environment.CurrentDirectory = home
+        Click(f, "Run")
+        Assert.Equal(Color.White.ToArgb(), Page(f).GetPixel(1, 1).ToArgb())
+        f.Close()
+        Directory.Delete(cut, True)
+    End Sub
+
     Public Shared Function Forms() As IEnumerable(Of Object())
         Return {GetType(RPmTheoJansen.RPmTheoJansen), GetType(RPmp4barpio.RPmp4barpio), GetType(RPfk2r.RPfk2r), GetType(RPmquadleg.RPmquadleg),
                 GetType(TorvaLio3Dch.TorvaLio3Dch), GetType(RCamcurve.RCamcurve), GetType(RPmp6barpo.RPmp6barpo)}.Select(Function(t) New Object() {t})

@@ -87,6 +87,10 @@ Public Class RPmTheoJansenTests
         Assert.True(Ring(Page(f), Joint(Pair, 181, 10), Color.Magenta))
         Assert.True(Ring(Page(f), Joint(Pair, 1, 9, True), Color.Red))
         Assert.True(Ring(Page(f), Joint(Pair, 181, 10, True), Color.Magenta))
+        ' A page button clicked while a movie plays does nothing, and the movie runs to its end.
+        ClickDuring(f, "MovieSL", "NextP")
+        Assert.True(Ring(Page(f), Joint(Leg, 361, 9), Color.Red))
+        Assert.False(Ring(Page(f), Joint(Leg, 181, 10), Color.Magenta))
         f.Close()
     End Sub
 

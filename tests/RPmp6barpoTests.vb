@@ -52,6 +52,10 @@ Public Class RPmp6barpoTests
         Assert.True(Ring(Page(f), Joint(361, 5), Color.Red))
         Assert.True(Near(Page(f), Joint(361, 6), Color.Red, 0))
         Assert.False(Near(Page(f), Joint(181, 6), Color.Red, 0))
+        ' PrevP clicked while the animation plays does nothing, and the animation runs to its end.
+        ClickDuring(f, "NextP", "PrevP")
+        Assert.True(Ring(Page(f), Joint(361, 5), Color.Red))
+        Assert.False(Near(Page(f), Joint(181, 6), Color.Red, 0))
         Click(f, "PrevP")
         Assert.True(Near(Page(f), Joint(181, 6), Color.Red, 0))
         f.Close()

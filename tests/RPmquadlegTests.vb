@@ -97,6 +97,10 @@ Public Class RPmquadlegTests
         Click(f, "Movie4L")
         Assert.True(Ring(Page(f), Joint(361, 4), Color.Red))
         Assert.True(Ring(Page(f), Joint(181, 4), Color.Magenta))
+        ' A page button clicked while a movie plays does nothing, and the movie runs to its end.
+        ClickDuring(f, "Movie2L", "NextP")
+        Assert.True(Ring(Page(f), Joint(361, 4), Color.Red))
+        Assert.False(Ring(Page(f), Joint(181, 4), Color.Magenta))
         f.Close()
     End Sub
 End Class

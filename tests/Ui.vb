@@ -33,6 +33,22 @@ Module Ui
         Next
     End Sub
 
+    ''' <summary>
+    ''' Clicks first and, from a timer that fires in its frame loop, then clicks button.
+    ''' </summary>
+    Sub ClickDuring(f As Form, first As String, button As String)
+        Dim t As New Timer With {.Interval = 50}, clicked = False
+        AddHandler t.Tick, Sub()
+                               t.Stop()
+                               clicked = True
+                               Click(f, button)
+                           End Sub
+        t.Start()
+        Click(f, first)
+        t.Stop()
+        Assert.True(clicked, button & " was not clicked during " & first)
+    End Sub
+
     Function Page(f As Form) As Bitmap
         Return CType(f.Controls("PictureBox1"), PictureBox).Image
     End Function

@@ -39,6 +39,7 @@ Public Class RPmTheoJansen
         Dim PAI5, THET, PHI, XCHG As Double
         Dim i, IJ, j, K, LL, M, NN As Integer
 
+        Try
         If P_page = 1 Then
             ' The path is relative to the working directory, three levels up. Input reads values
             ' strictly in sequence, so the order below must match the file layout exactly.
@@ -428,8 +429,8 @@ Public Class RPmTheoJansen
                 SYMBOL = "θ=" & Str(LPC - 1) & "°" & "　　　"
                 PSYMBOL(graph)
                 ' Refresh shows the frame, Sleep paces it, and DoEvents keeps the form responsive.
-                ' Buttons clicked meanwhile run their handlers inside this loop. Run, SaveG and
-                ' PrintG do nothing then, because graphIsCreated stays False until P_RELEASE.
+                ' Buttons clicked meanwhile run their handlers inside this loop. They do nothing
+                ' then, because graphIsCreated stays False until P_RELEASE.
                 PictureBox1.Refresh()
                 System.Threading.Thread.Sleep(10)
                 Application.DoEvents()
@@ -937,7 +938,11 @@ Public Class RPmTheoJansen
         End If
 
         '終了処理
-        P_RELEASE()
+        Finally
+            ' This runs after a failed read too, so the file is closed and the buttons work again.
+            FileClose(1)
+            P_RELEASE()
+        End Try
 
     End Sub
 
@@ -1187,6 +1192,7 @@ Public Class RPmTheoJansen
     Private Sub P_INITIALIZE()
         '仮想グラフィック領域イメージの定義
         '仮想グラフィック領域イメージ(Bitmap)の生成
+        PictureBox1.Image?.Dispose()
         PictureBox1.Image = New Bitmap(PictureBox1.ClientRectangle.Width, PictureBox1.ClientRectangle.Height)
         'Graphicsオブジェクトの生成
         graph = Graphics.FromImage(PictureBox1.Image)
@@ -1194,8 +1200,8 @@ Public Class RPmTheoJansen
     End Sub
     '
     Private Sub P_RELEASE()
-        ' Setting graphIsCreated to True marks the bitmap as finished. Run, SaveG and PrintG act
-        ' only in that state.
+        ' Setting graphIsCreated to True marks the bitmap as finished. The buttons act only in
+        ' that state.
         graph.Dispose()
         graphIsCreated = True
     End Sub
@@ -1212,23 +1218,26 @@ Public Class RPmTheoJansen
     
 
     Private Sub NextP_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NextP.Click
-        Call P_INITIALIZE()
-        ' NextP and PrevP do not check graphIsCreated and expect page 1 to have filled XJ and YJ
-        ' already.
-        P_page = 4
-        ' NextP steps 5 rows: 1, 6, …, 356. The next step gives 361 and wraps to 1, so NextP never
-        ' shows row 361, while PrevP from 1 goes to 361.
-        LEGPOS = LEGPOS + 5
-        If LEGPOS >= 361 Then LEGPOS = 1
-        Call Exe()
+        If (graphIsCreated) Then
+            Call P_INITIALIZE()
+            ' NextP and PrevP expect page 1 to have filled XJ and YJ already.
+            P_page = 4
+            ' NextP steps 5 rows: 1, 6, …, 356. The next step gives 361 and wraps to 1, so NextP never
+            ' shows row 361, while PrevP from 1 goes to 361.
+            LEGPOS = LEGPOS + 5
+            If LEGPOS >= 361 Then LEGPOS = 1
+            Call Exe()
+        End If
     End Sub
 
     Private Sub PrevP_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PrevP.Click
-        Call P_INITIALIZE()
-        P_page = 4
-        LEGPOS = LEGPOS - 5
-        If LEGPOS <= 0 Then LEGPOS = 361
-        Call Exe()
+        If (graphIsCreated) Then
+            Call P_INITIALIZE()
+            P_page = 4
+            LEGPOS = LEGPOS - 5
+            If LEGPOS <= 0 Then LEGPOS = 361
+            Call Exe()
+        End If
     End Sub
     Private Sub SaveG_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SaveG.Click
         If (graphIsCreated) Then
@@ -1265,6 +1274,8 @@ Public Class RPmTheoJansen
                 'ダイアログボックスで[OK]が選択された時は印刷する
                 pd.Print()
             End If
+            pdlg.Dispose()
+            pd.Dispose()
         End If
     End Sub
     ''' <summary>
@@ -1281,35 +1292,47 @@ Public Class RPmTheoJansen
     ''' 1, which reloads the files.
     ''' </summary>
     Private Sub Trajectory_Click(sender As Object, e As EventArgs) Handles Trajectory.Click
-        Call P_INITIALIZE()
-        P_page += 1
-        If P_page >= 4 Then P_page = 1
-        Call Exe()
+        If (graphIsCreated) Then
+            Call P_INITIALIZE()
+            P_page += 1
+            If P_page >= 4 Then P_page = 1
+            Call Exe()
+        End If
     End Sub
     Private Sub MovieSL_Click(sender As Object, e As EventArgs) Handles MovieSL.Click
-        Call P_INITIALIZE()
-        P_page = 5
-        Call Exe()
+        If (graphIsCreated) Then
+            Call P_INITIALIZE()
+            P_page = 5
+            Call Exe()
+        End If
     End Sub
     Private Sub MovieDL_Click(sender As Object, e As EventArgs) Handles MovieDL.Click
-        Call P_INITIALIZE()
-        P_page = 6
-        Call Exe()
+        If (graphIsCreated) Then
+            Call P_INITIALIZE()
+            P_page = 6
+            Call Exe()
+        End If
     End Sub
     Private Sub MovieQL_Click(sender As Object, e As EventArgs) Handles MovieQL.Click
-        Call P_INITIALIZE()
-        P_page = 7
-        Call Exe()
+        If (graphIsCreated) Then
+            Call P_INITIALIZE()
+            P_page = 7
+            Call Exe()
+        End If
     End Sub
     Private Sub Relative_Click(sender As Object, e As EventArgs) Handles Relative.Click
-        Call P_INITIALIZE()
-        P_page = 8
-        Call Exe()
+        If (graphIsCreated) Then
+            Call P_INITIALIZE()
+            P_page = 8
+            Call Exe()
+        End If
     End Sub
     Private Sub Walking_Click(sender As Object, e As EventArgs) Handles Walking.Click
-        Call P_INITIALIZE()
-        P_page = 9
-        Call Exe()
+        If (graphIsCreated) Then
+            Call P_INITIALIZE()
+            P_page = 9
+            Call Exe()
+        End If
     End Sub
 
 

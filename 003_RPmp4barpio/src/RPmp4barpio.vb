@@ -48,6 +48,7 @@ Public Class RPmp4barpio
         Dim XGM As Double
         Dim YGM As Double
         Dim XM1, XC2, YM1, YP1, XR2, YR3 As Double
+        Try
         '
         If P_page <> 2 AndAlso P_page <> 3 Then
             '-------------------------------------------------------------
@@ -496,7 +497,11 @@ Public Class RPmp4barpio
             NDPLOT = ND
         End If
         '
-        P_RELEASE()
+        Finally
+            ' This runs after a failed read too, so the file is closed and the buttons work again.
+            FileClose(1)
+            P_RELEASE()
+        End Try
         '
     End Sub
     ''' <summary>
@@ -527,6 +532,7 @@ Public Class RPmp4barpio
     ''' </summary>
     Private Sub P_INITIALIZE()
         '
+        PictureBox1.Image?.Dispose()
         PictureBox1.Image = New Bitmap(PictureBox1.ClientRectangle.Width, PictureBox1.ClientRectangle.Height)
 
         '
@@ -606,6 +612,8 @@ Public Class RPmp4barpio
             If pdlg.ShowDialog() = Windows.Forms.DialogResult.OK Then
                 pd.Print()
             End If
+            pdlg.Dispose()
+            pd.Dispose()
         End If
     End Sub
     Private Sub pd_PrintPage(ByVal sender As System.Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs)

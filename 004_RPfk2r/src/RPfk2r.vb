@@ -25,10 +25,11 @@ Public Class RPfk2r
     ''' <summary>
     ''' Draws page P_page. Page 1 falls through the Select to read the file. Pages 2 to 4 jump past
     ''' it and plot whatever the last page-1 pass loaded. graphIsCreated stays False for the whole
-    ''' call and is set back only by P_RELEASE at NEXTP1.
+    ''' call and is set back only by P_RELEASE in the Finally after NEXTP1.
     ''' </summary>
     Private Sub Exe()
         Dim I, J As Integer
+        Try
         Select Case P_page
 
             Case 1
@@ -44,9 +45,7 @@ Public Class RPfk2r
 
         End Select
         ' The path is relative to the working directory. Values are read in file order: 11 header
-        ' values, then ND records of 13 values each, 2624 values in all for ND = 201. If the file
-        ' is missing or short, the exception skips P_RELEASE and graphIsCreated stays False, so
-        ' every button does nothing afterwards.
+        ' values, then ND records of 13 values each, 2624 values in all for ND = 201.
         FileOpen(1, "../../../PFKP2R.DAT", OpenMode.Input)
         Input(1, STUDENT_NAME)
         Input(1, PROGRAM_NAME)
@@ -802,7 +801,11 @@ INP4:
         NDPLOT = ND
 
 NEXTP1:
-        P_RELEASE()
+        Finally
+            ' This runs after a failed read too, so the file is closed and the buttons work again.
+            FileClose(1)
+            P_RELEASE()
+        End Try
     End Sub
 
     Private Sub Phead()
@@ -847,6 +850,7 @@ NEXTP1:
     Private Sub P_INITIALIZE()
         ' Each page draws on a new bitmap sized to the picture box, which replaces the previous
         ' page's image.
+        PictureBox1.Image?.Dispose()
         PictureBox1.Image = New Bitmap(PictureBox1.ClientRectangle.Width, PictureBox1.ClientRectangle.Height)
         graph = Graphics.FromImage(PictureBox1.Image)
         ' graphIsCreated False marks a page in progress. The handlers below refuse to start
@@ -927,6 +931,8 @@ NEXTP1:
             If pDialog.ShowDialog() = Windows.Forms.DialogResult.OK Then
                 pd.Print()
             End If
+            pDialog.Dispose()
+            pd.Dispose()
         End If
     End Sub
 

@@ -21,6 +21,7 @@ Public Class RPmquadleg
         Dim DUMMY As Double
         Dim I, J As Integer
 
+        Try
         ' Page 1 falls through to read the data file. Every other page jumps past it and reuses
         ' what the last page-1 run left in the arrays.
         Select Case P_page
@@ -426,7 +427,11 @@ Public Class RPmquadleg
         NDPLOT = ND
 
 8000:         're-choice P_PAGE
-        Call P_RELEASE()
+        Finally
+            ' This runs after a failed read too, so the file is closed and the buttons work again.
+            FileClose(1)
+            Call P_RELEASE()
+        End Try
 
     End Sub
 
@@ -501,6 +506,7 @@ Public Class RPmquadleg
     ''' under way.
     ''' </summary>
     Private Sub P_INITIALIZE() 'CLEAR PICTUREBOX1 AND INITIALIZE "GRAPH"
+        PictureBox1.Image?.Dispose()
         PictureBox1.Image = New Bitmap(PictureBox1.ClientRectangle.Width, PictureBox1.ClientRectangle.Height)
         graph = Graphics.FromImage(PictureBox1.Image)
         graphIsCreated = False
@@ -516,8 +522,7 @@ Public Class RPmquadleg
     End Sub
 
     Private Sub Run_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Run.Click
-        ' Run, SaveG and PrintG act only after a page has finished and released its Graphics; the
-        ' other page buttons do not check this flag.
+        ' Every button acts only after a page has finished and released its Graphics.
         If graphIsCreated Then  'Check if a previous graph has been deleted for a new graph
             P_INITIALIZE() 'Initialize graphic image
             P_page = 1
@@ -531,26 +536,30 @@ Public Class RPmquadleg
 
 
     Private Sub NextP_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NextP.Click
-        Call P_INITIALIZE()
-        P_page = 5
-        LEGPOS = LEGPOS + 5
-        ' Forward stepping runs 1, 6, …, 356 and then back to 1; row 361 is reached only by PrevP.
-        If LEGPOS >= 361 Then
-            LEGPOS = 1
+        If graphIsCreated Then
+            Call P_INITIALIZE()
+            P_page = 5
+            LEGPOS = LEGPOS + 5
+            ' Forward stepping runs 1, 6, …, 356 and then back to 1; row 361 is reached only by PrevP.
+            If LEGPOS >= 361 Then
+                LEGPOS = 1
+            End If
+            Call Exe()
         End If
-        Call Exe()
     End Sub
 
 
     Private Sub PrevP_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PrevP.Click
-        Call P_INITIALIZE()
-        P_page = 5
-        LEGPOS = LEGPOS - 5
-        ' Going back from any row 1–5 wraps to 361, then continues 356, 351, ….
-        If LEGPOS <= 0 Then
-            LEGPOS = 361
+        If graphIsCreated Then
+            Call P_INITIALIZE()
+            P_page = 5
+            LEGPOS = LEGPOS - 5
+            ' Going back from any row 1–5 wraps to 361, then continues 356, 351, ….
+            If LEGPOS <= 0 Then
+                LEGPOS = 361
+            End If
+            Call Exe()
         End If
-        Call Exe()
     End Sub
 
     Private Sub SaveG_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SaveG.Click
@@ -577,6 +586,8 @@ Public Class RPmquadleg
             If printDialog1.ShowDialog() = DialogResult.OK Then
                 pd.Print()
             End If
+            printDialog1.Dispose()
+            pd.Dispose()
 
         End If
     End Sub
@@ -587,28 +598,34 @@ Public Class RPmquadleg
 
 
     Private Sub Trajectory_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Trajectory.Click
-        Call P_INITIALIZE()
-        ' Cycles 1 → 2 → 3 → 4 → 1. Coming from page 5, 6 or 7 also restarts at 1, which rereads
-        ' the data file.
-        P_page = P_page + 1
-        If P_page >= 5 Then
-            P_page = 1
-        End If
+        If graphIsCreated Then
+            Call P_INITIALIZE()
+            ' Cycles 1 → 2 → 3 → 4 → 1. Coming from page 5, 6 or 7 also restarts at 1, which rereads
+            ' the data file.
+            P_page = P_page + 1
+            If P_page >= 5 Then
+                P_page = 1
+            End If
 
-        Call Exe()
+            Call Exe()
+        End If
     End Sub
 
 
     Private Sub Movie2L_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Movie2L.Click
-        Call P_INITIALIZE()
-        P_page = 6
-        Call Exe()
+        If graphIsCreated Then
+            Call P_INITIALIZE()
+            P_page = 6
+            Call Exe()
+        End If
     End Sub
 
     Private Sub Movie4L_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Movie4L.Click
-        Call P_INITIALIZE()
-        P_page = 7
-        Call Exe()
+        If graphIsCreated Then
+            Call P_INITIALIZE()
+            P_page = 7
+            Call Exe()
+        End If
     End Sub
 
     Private Sub PictureBox1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PictureBox1.Click

@@ -39,6 +39,7 @@ Public Class TorvaLio3Dch
     '------------------------------------------------------------------
 
     Private Sub Exe()
+        Try
         ' Page 1 falls through to read the data file. Pages 2 to 5 jump past the read and reuse
         ' the arrays filled by the last page 1 run, so page 1 must be drawn first.
         If P_page = 1 Then
@@ -584,9 +585,13 @@ label5:
         NUMPEN = 3 : SLINE(graph)
 
 label19:
-        ' Disposes only the Graphics object. The finished bitmap stays in PictureBox1.Image for
-        ' saving and printing, and the flag set here re-enables the buttons.
-        P_RELEASE()
+        Finally
+            ' Disposes only the Graphics object. The finished bitmap stays in PictureBox1.Image for
+            ' saving and printing, and the flag set here re-enables the buttons. This runs after a
+            ' failed read too, so the file is closed and the buttons work again.
+            FileClose(1)
+            P_RELEASE()
+        End Try
     End Sub
     ''' <summary>
     ''' Draws the common header on every page: date, time, name, title and the structure parameters.
@@ -631,6 +636,7 @@ label19:
     ''' </summary>
     Private Sub P_INITIALIZE()
         'Bitmap(cnvBMP)の'設定
+        PictureBox1.Image?.Dispose()
         PictureBox1.Image = New Bitmap(PictureBox1.ClientRectangle.Width, PictureBox1.ClientRectangle.Height)
         'graph変数をcnvBMPに結びつける．
         graph = Graphics.FromImage(PictureBox1.Image)
@@ -719,6 +725,8 @@ label1:
         If (pDialog.ShowDialog() = DialogResult.OK) Then
             pd.Print()
         End If
+        pDialog.Dispose()
+        pd.Dispose()
 label2:
     End Sub
 

@@ -16,6 +16,7 @@ Public Class RCamcurve
     Private Sub Exe()
         Dim I As Integer
 
+        Try
         ' Only page 1 has content; any other page skips straight to releasing the graphics.
         If P_page <> 1 Then GoTo NEXTOUT
         ' The path is relative to the working directory, three levels up, so it depends on where
@@ -124,8 +125,12 @@ Public Class RCamcurve
         SYMBOL = "JM=" + Str(JM) + " QM=" + Str(QM)
         PSYMBOL(graph)
 NEXTOUT:
-        ' Runs on every page so the flag is raised again and the buttons work.
-        P_RELEASE()
+        Finally
+            ' Runs on every page, and after a failed read, so the file is closed, the flag is raised
+            ' again and the buttons work.
+            FileClose(1)
+            P_RELEASE()
+        End Try
     End Sub
 
     'PRINT HEADING ROUTINE-----------------------------------------------------
@@ -146,6 +151,7 @@ NEXTOUT:
     'グラフィクス資源確保ルーチン
     Private Sub P_INITIALIZE()
         ' A fresh bitmap on each click discards the previous drawing.
+        Me.PictureBox1.Image?.Dispose()
         Me.PictureBox1.Image = New Bitmap(Me.PictureBox1.ClientRectangle.Width, Me.PictureBox1.ClientRectangle.Height)
         'PictureBox1に描画するためのGraphicsオブジェクトの取得
         graph = Graphics.FromImage(Me.PictureBox1.Image)
@@ -231,6 +237,8 @@ NEXTOUT:
             ' The handler leaves HasMorePages False, so exactly one page prints.
             pd.Print()
         End If
+        pdialog.Dispose()
+        pd.Dispose()
     End Sub
     Private Sub pd_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs)
 

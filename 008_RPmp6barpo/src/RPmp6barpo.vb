@@ -20,6 +20,7 @@ Public Class RPmp6barpo
 
         Dim IP As Integer
 
+        Try
         Select Case P_page
 
             Case 1
@@ -667,8 +668,12 @@ P5:
 
         NDPLOT = ND
 PEND:
-        ' Every page path ends here, so the Graphics is always disposed once drawing finishes.
-        P_RELEASE()
+        Finally
+            ' Every page path ends here, so the Graphics is always disposed once drawing finishes.
+            ' This runs after a failed read too, so the file is closed and the buttons work again.
+            FileClose(1)
+            P_RELEASE()
+        End Try
     End Sub
 
 
@@ -704,13 +709,14 @@ PEND:
     ''' while a page is being drawn.
     ''' </summary>
     Private Sub P_INITIALIZE()
+        PictureBox1.Image?.Dispose()
         PictureBox1.Image = New Bitmap(PictureBox1.ClientRectangle.Width, PictureBox1.ClientRectangle.Height)
         graph = Graphics.FromImage(PictureBox1.Image)
         graphIsCreated = False
     End Sub
     ''' <summary>
     ''' Disposing the Graphics ends drawing on the bitmap. The flag then goes True, so Run, NextP,
-    ''' SaveG and PrintG only act on a finished page.
+    ''' PrevP, SaveG and PrintG only act on a finished page.
     ''' </summary>
     Private Sub P_RELEASE()
         graph.Dispose()
@@ -740,12 +746,13 @@ PEND:
     End Sub
 
     Private Sub PrevP_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PrevP.Click
-        ' Unlike NextP, this does not check graphIsCreated.
-        Call P_INITIALIZE()
-        P_page = P_page - 1
-        ' Going back to page 1 rereads both data files.
-        If P_page <= 0 Then P_page = 1
-        Call Exe()
+        If graphIsCreated Then
+            Call P_INITIALIZE()
+            P_page = P_page - 1
+            ' Going back to page 1 rereads both data files.
+            If P_page <= 0 Then P_page = 1
+            Call Exe()
+        End If
     End Sub
 
     Private Sub SaveG_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SaveG.Click
@@ -785,6 +792,8 @@ PEND:
                 pd.Print()
 
             End If
+            printDlg.Dispose()
+            pd.Dispose()
         End If
 
     End Sub

@@ -286,6 +286,8 @@ Partial Module Module1
         ' DrawString places the top-left corner of the text at (IX, IY).
         graph.DrawString(D_SYMBOL, CF, CB, IX, IY)
 
+        CF.Dispose()
+        CB.Dispose()
     End Sub
 
     '*****************************
@@ -316,6 +318,8 @@ Partial Module Module1
         graph.RotateTransform(90)
         graph.TranslateTransform(-IX, -IY - d.Width / 2)
 
+        CF.Dispose()
+        CB.Dispose()
     End Sub
 
     '*****************************
@@ -335,6 +339,8 @@ Partial Module Module1
         graph.DrawString(D_SYMBOL, CF, CB, IX, IY)
 
 
+        CF.Dispose()
+        CB.Dispose()
     End Sub
 
 

@@ -7,6 +7,8 @@ Partial Module Module1
         Dim xPos As Integer = CInt(Int(P_XSTR))
         Dim yPos As Integer = CInt(Int(P_H - P_YSTR - P_HS))
         graph.DrawString(D_SYMBOL, labelFont, brush, xPos, yPos)
+        labelFont.Dispose()
+        brush.Dispose()
     End Sub
 
     Public Sub PNUMCHK()
@@ -206,5 +208,8 @@ Partial Module Module1
                 supStarted = False
             End If
         Next
+        bigFont.Dispose()
+        smallFont.Dispose()
+        brush.Dispose()
     End Sub
 End Module

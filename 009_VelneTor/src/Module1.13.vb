@@ -138,5 +138,8 @@ Partial Module Module1
                 ZURE = False : SUP = False : SUB1 = False : SPACES = False
             End If
         Next I
+        BFONT.Dispose()
+        KFONT.Dispose()
+        BRUSH.Dispose()
     End Sub
 End Module

@@ -188,6 +188,9 @@ Partial Module Module1
             End If
         Next
 
+        DFont1.Dispose()
+        DFont2.Dispose()
+        DBrush.Dispose()
     End Sub
 #End Region
 End Module

@@ -85,13 +85,13 @@ Partial Module Module1
                         SFLAG = True
                     Else
                         ekrakuzu = ekrakuzu - can_symbol_s
-                        If line_character = "i" Then ekrakuzu = ekrakuzu - can_symbol_w
-                        If line_character = "j" Then ekrakuzu = ekrakuzu - can_symbol_w
-                        If line_character = "f" Then ekrakuzu = ekrakuzu - can_symbol_w
-                        If line_character = "l" Then ekrakuzu = ekrakuzu - can_symbol_w
-                        If line_character = "t" Then ekrakuzu = ekrakuzu - can_symbol_w
-                        If line_character = "r" Then ekrakuzu = ekrakuzu - can_symbol_w
-                        If line_character = "I" Then ekrakuzu = ekrakuzu - can_symbol_w
+                        If line_character = "i" Then ekrakuzu = ekrakuzu + can_symbol_w
+                        If line_character = "j" Then ekrakuzu = ekrakuzu + can_symbol_w
+                        If line_character = "f" Then ekrakuzu = ekrakuzu + can_symbol_w
+                        If line_character = "l" Then ekrakuzu = ekrakuzu + can_symbol_w
+                        If line_character = "t" Then ekrakuzu = ekrakuzu + can_symbol_w
+                        If line_character = "r" Then ekrakuzu = ekrakuzu + can_symbol_w
+                        If line_character = "I" Then ekrakuzu = ekrakuzu + can_symbol_w
                         SFLAG = False
                     End If
                 End If
@@ -179,6 +179,9 @@ Partial Module Module1
 
             End If
         Next
+        sig_font.Dispose()
+        sig_mojiF.Dispose()
+        Wp.Dispose()
     End Sub
 
 
@@ -201,6 +204,8 @@ Partial Module Module1
         DTL = YY.ToString + "/" + MM.ToString + "/" + DD.ToString
 
         graph.DrawString(DTL, sig_font, Wp, 38, 10)
+        sig_font.Dispose()
+        Wp.Dispose()
     End Sub
 
     Sub PLOTTIME(ByVal graph As Object)
@@ -222,5 +227,7 @@ Partial Module Module1
 
         ' This is a fixed pixel position to the right of the date stamp at x = 38.
         graph.DrawString(DTL, sig_font, Wp, 110, 10)
+        sig_font.Dispose()
+        Wp.Dispose()
     End Sub
 End Module

@@ -38,6 +38,7 @@ Partial Module Module1
         SYMBOL = TSYMBOL
         PXSYMBOL = TPXSYMBOL
         PYSYMBOL = TPYSYMBOL
+        PBOXPEN.Dispose()
     End Sub
 
 End Module

@@ -141,6 +141,7 @@ Partial Module Module1
         ' Rebuilds the pen from the restored globals so later drawing is unaffected.
         P_PSELECTION()
 
+        penbk.Dispose()
     End Sub
 
 

@@ -195,6 +195,7 @@ Partial Module Module1
         End If
         P_XSTR = XSTR : P_YSTR = YSTR
         Call GSYMBOLV(graph)
+        ypen1.Dispose()
     End Sub
     Public Sub LNAXES(ByVal graph)
         ' Grids are drawn first so the labels paint over grid lines.

@@ -434,6 +434,7 @@ Partial Module Module1
 
 		GSYMBOLV(graph)
 
+		GRAPHICS.Dispose()
 	End Sub
 
 End Module

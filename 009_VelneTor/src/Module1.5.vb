@@ -22,6 +22,7 @@ Partial Module Module1
 
             graph.DrawLine(LPEN, XX, Y1, XX, Y2)
         Next
+        LPEN.Dispose()
     End Sub
     Sub GRIDY(ByVal graph)
         Dim YY As Integer, X1 As Integer, X2 As Integer
@@ -36,6 +37,7 @@ Partial Module Module1
 
             graph.DrawLine(LPEN, X1, YY, X2, YY)
         Next
+        LPEN.Dispose()
     End Sub
     Sub GRIDLX(ByVal graph)
         Dim XX As Integer, Y1 As Integer, Y2 As Integer, NX1 As Integer, NX2 As Integer
@@ -71,6 +73,7 @@ Partial Module Module1
         XX = Int(P_XS + P_XL)
         graph.DrawLine(LPEN, XX, Y1, XX, Y2)
 
+        LPEN.Dispose()
     End Sub
 
     Sub GRIDLY(ByVal graph)
@@ -103,6 +106,7 @@ Partial Module Module1
         YY = Int(P_H - P_YS - P_YL)
         graph.DrawLine(LPEN, X1, YY, X2, YY)
 
+        LPEN.Dispose()
     End Sub
 
     Sub GRID3D(ByVal graph)
@@ -176,6 +180,7 @@ Partial Module Module1
             Next
         Next
 
+        LPEN.Dispose()
     End Sub
 
     Sub SAAXES(ByVal graph)

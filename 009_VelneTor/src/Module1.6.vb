@@ -24,6 +24,7 @@ Partial Module Module1
         IY2 = Int(P_H - P_YS + 0.12 * P_SCF)
         graph.DrawLine(APEN, IX1, IY1, IX2, IY2)
 
+        APEN.Dispose()
     End Sub
 
     Sub AAXISY(ByVal graph As Object)
@@ -49,6 +50,7 @@ Partial Module Module1
         IX1 = Int(P_XS - 0.12 * P_SCF)
         graph.DrawLine(APEN, IX1, IY1, IX2, IY2)
 
+        APEN.Dispose()
     End Sub
 
     Sub AXISNX(ByVal graph As Object)
@@ -289,6 +291,7 @@ Partial Module Module1
         P_YSTR = I0
         Call GSYMBOLV(graph)
 
+        APEN.Dispose()
     End Sub
 
     Sub LAXISNX(ByVal graph As Object)

@@ -157,9 +157,11 @@ Public Partial Module Module1
 
         graph.Clear(Color.White)
 
+        If P_PKIND IsNot Nothing Then P_PKIND.Dispose()
         P_PKIND = New Pen(Color.Black, 1)
 
 
+        If P_BCOLOR IsNot Nothing Then P_BCOLOR.Dispose()
         P_BCOLOR = New SolidBrush(Color.Black)
 
         ' P_H becomes 18 * 38 = 684 pixels.
@@ -189,6 +191,7 @@ Public Partial Module Module1
         If PENTHICK = 3 Then P_THICK = 5
         If PENTHICK = 4 Then P_THICK = 3
         ' A NUMPEN outside 0 to 7 leaves the previous pen in place.
+        If NUMPEN >= 0 And NUMPEN <= 7 And P_PKIND IsNot Nothing Then P_PKIND.Dispose()
         If NUMPEN = 0 Then P_PKIND = New Pen(Color.White, P_THICK)
         If NUMPEN = 1 Then P_PKIND = New Pen(Color.Blue, P_THICK)
         If NUMPEN = 2 Then P_PKIND = New Pen(Color.Red, P_THICK)
@@ -201,6 +204,7 @@ Public Partial Module Module1
 
     Public Sub P_BSELECTION()
         ' Uses the same palette order as P_PSELECTION, so a pen and a fill can share one NUMPEN.
+        If NUMPEN >= 0 And NUMPEN <= 7 And P_BCOLOR IsNot Nothing Then P_BCOLOR.Dispose()
         If NUMPEN = 0 Then P_BCOLOR = New SolidBrush(Color.White)
         If NUMPEN = 1 Then P_BCOLOR = New SolidBrush(Color.Blue)
         If NUMPEN = 2 Then P_BCOLOR = New SolidBrush(Color.Red)
@@ -213,6 +217,7 @@ Public Partial Module Module1
 
     Public Sub P_BPSELECTION()
         ' Polygon fills follow NUMPOLYGON, not NUMPEN, through the same palette.
+        If NUMPOLYGON >= 0 And NUMPOLYGON <= 7 And P_BCOLOR IsNot Nothing Then P_BCOLOR.Dispose()
         If NUMPOLYGON = 0 Then P_BCOLOR = New SolidBrush(Color.White)
         If NUMPOLYGON = 1 Then P_BCOLOR = New SolidBrush(Color.Blue)
         If NUMPOLYGON = 2 Then P_BCOLOR = New SolidBrush(Color.Red)
