@@ -74,7 +74,7 @@ Public Class ProgramTests
         Dim f = Open(form)
         Dim home = Environment.CurrentDirectory
         Dim cut = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString())
-        IO.File.WriteAllLines(Path.Combine(Directory.CreateDirectory(cut).FullName, file), IO.File.ReadLines(Path.Combine(Folder(form), "src", file)).Take(4))
+        IO.File.WriteAllLines(Path.Combine(Directory.CreateDirectory(cut).FullName, file), IO.File.ReadLines(Path.Combine(Folder(form), file)).Take(4))
         Environment.CurrentDirectory = Directory.CreateDirectory(Path.Combine(cut, "a/b/c")).FullName
         Assert.ThrowsAny(Of Exception)(Sub() Click(f, "Run"))
         Environment.CurrentDirectory = home

@@ -11,17 +11,17 @@ Module Ui
     Public ReadOnly Root As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../.."))
 
     ''' <summary>
-    ''' The part's folder: the one whose name ends in the form's name.
+    ''' The part's folder: src/ and the form's name.
     ''' </summary>
     Function Folder(form As Type) As String
-        Return Directory.GetDirectories(Root, "0*_" & form.Name).Single()
+        Return Path.Combine(Root, "src", form.Name)
     End Function
 
     ''' <summary>
     ''' Creates a program's form and shows it, working in the folder its start command runs from.
     ''' </summary>
     Function Open(form As Type) As Form
-        Environment.CurrentDirectory = Path.Combine(Folder(form), "src/bin/Debug/net48")
+        Environment.CurrentDirectory = Path.Combine(Folder(form), "bin/Debug/net48")
         Dim f As Form = Activator.CreateInstance(form)
         f.Show()
         Return f
@@ -57,7 +57,7 @@ Module Ui
     ''' The numbers of a program's data file in order, its quoted names left out.
     ''' </summary>
     Function Data(form As Type, file As String) As Double()
-        Return IO.File.ReadAllText(Path.Combine(Folder(form), "src", file)).Split({","c, ControlChars.Lf, ControlChars.Cr}, StringSplitOptions.RemoveEmptyEntries) _
+        Return IO.File.ReadAllText(Path.Combine(Folder(form), file)).Split({","c, ControlChars.Lf, ControlChars.Cr}, StringSplitOptions.RemoveEmptyEntries) _
             .Where(Function(s) Not s.StartsWith("""")).Select(Function(s) Double.Parse(s, Globalization.CultureInfo.InvariantCulture)).ToArray()
     End Function
 
