@@ -18,7 +18,7 @@ Public Class Module1Tests
     ''' </summary>
     Sub Dispose() Implements IDisposable.Dispose
         G.Dispose()
-        graphIsCreated = True
+        graphIsReleased = True
     End Sub
 
     Sub SetFrame(x0 As Double, y0 As Double, xf As Double, yf As Double, nx As Integer, ny As Integer,

@@ -156,19 +156,19 @@ NEXTOUT:
         'PictureBox1に描画するためのGraphicsオブジェクトの取得
         graph = Graphics.FromImage(Me.PictureBox1.Image)
         'フラグを下げる
-        graphIsCreated = False
+        graphIsReleased = False
     End Sub
     'グラフィクス資源解放ルーチン
     Private Sub P_RELEASE()
         graph.Dispose()
         '描画できるようにフラグを立てる
-        graphIsCreated = True
+        graphIsReleased = True
     End Sub
 
     'Runボタンのクリックイベント
     Private Sub Run_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Run.Click
         'まだ描画中の場合は戻る
-        If graphIsCreated = False Then
+        If graphIsReleased = False Then
             ' The flag is False between P_INITIALIZE and P_RELEASE, so a click during a draw is
             ' ignored.
             Exit Sub
@@ -183,7 +183,7 @@ NEXTOUT:
     '次のページ
     Private Sub NextP_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NextP.Click
         'まだ描画中の場合は戻る
-        If graphIsCreated = False Then
+        If graphIsReleased = False Then
             Exit Sub
         End If
         'クリア
@@ -208,7 +208,7 @@ NEXTOUT:
     End Sub
     '描画したものを保存させるメソッド
     Private Sub SaveG_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SaveG.Click
-        If graphIsCreated = False Then Exit Sub
+        If graphIsReleased = False Then Exit Sub
         Dim Filename As String
         '保存先の選択
         If SaveFileDialog1.ShowDialog = Windows.Forms.DialogResult.OK Then
@@ -223,7 +223,7 @@ NEXTOUT:
     End Sub
     '印刷する
     Private Sub PrintG_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PrintG.Click
-        If graphIsCreated = False Then Exit Sub
+        If graphIsReleased = False Then Exit Sub
         '印刷ドキュメントの作成
         Dim pd As New System.Drawing.Printing.PrintDocument()
         'PrintPageのイベントハンドラに処理を追加

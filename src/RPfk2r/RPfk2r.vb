@@ -24,7 +24,7 @@ Public Class RPfk2r
 
     ''' <summary>
     ''' Draws page P_page. Page 1 falls through the Select to read the file. Pages 2 to 4 jump past
-    ''' it and plot whatever the last page-1 pass loaded. graphIsCreated stays False for the whole
+    ''' it and plot whatever the last page-1 pass loaded. graphIsReleased stays False for the whole
     ''' call and is set back only by P_RELEASE in the Finally after NEXTP1.
     ''' </summary>
     Private Sub Exe()
@@ -790,7 +790,7 @@ INP4:
             NUMPEN = 7
             DCPLOT(graph)
             ' Refresh shows the frame, and DoEvents lets the window repaint and take input during
-            ' the loop. Button clicks that arrive here are ignored because graphIsCreated is still
+            ' the loop. Button clicks that arrive here are ignored because graphIsReleased is still
             ' False.
             PictureBox1.Refresh()
             System.Threading.Thread.Sleep(10)
@@ -853,9 +853,9 @@ NEXTP1:
         PictureBox1.Image?.Dispose()
         PictureBox1.Image = New Bitmap(PictureBox1.ClientRectangle.Width, PictureBox1.ClientRectangle.Height)
         graph = Graphics.FromImage(PictureBox1.Image)
-        ' graphIsCreated False marks a page in progress. The handlers below refuse to start
+        ' graphIsReleased False marks a page in progress. The handlers below refuse to start
         ' another page until P_RELEASE sets it True.
-        graphIsCreated = False
+        graphIsReleased = False
 
     End Sub
 
@@ -863,11 +863,11 @@ NEXTP1:
         ' Only the Graphics is released. The bitmap stays in PictureBox1.Image for saving and
         ' printing.
         graph.Dispose()
-        graphIsCreated = True
+        graphIsReleased = True
     End Sub
     Private Sub Run_Click(sender As Object, e As EventArgs) Handles Run.Click
         ' Run always restarts at page 1, the only page that reads the data file.
-        If graphIsCreated Then
+        If graphIsReleased Then
             P_INITIALIZE()
             P_page = 1
             Exe()
@@ -875,7 +875,7 @@ NEXTP1:
     End Sub
 
     Private Sub NextP_Click(sender As Object, e As EventArgs) Handles NextP.Click
-        If graphIsCreated Then
+        If graphIsReleased Then
             P_INITIALIZE()
             ' The page is clamped to Pagemax, so NextP on page 4 replays the animation.
             P_page = P_page + 1
@@ -887,7 +887,7 @@ NEXTP1:
     End Sub
 
     Private Sub PrevP_Click(sender As Object, e As EventArgs) Handles PrevP.Click
-        If graphIsCreated Then
+        If graphIsReleased Then
             P_INITIALIZE()
             P_page = P_page - 1
             ' The page is clamped at 1, so PrevP on page 1 reads the file and redraws page 1
@@ -900,7 +900,7 @@ NEXTP1:
     End Sub
 
     Private Sub SaveG_Click(sender As Object, e As EventArgs) Handles SaveG.Click
-        If graphIsCreated Then
+        If graphIsReleased Then
             Dim myFile As String
 
             ' ダイアログボックスを表示する
@@ -918,7 +918,7 @@ NEXTP1:
     End Sub
 
     Private Sub PrintG_Click(sender As Object, e As EventArgs) Handles PrintG.Click
-        If graphIsCreated Then
+        If graphIsReleased Then
             Dim pd As New Drawing.Printing.PrintDocument()
 
             AddHandler pd.PrintPage, AddressOf pd_PrintPage

@@ -430,7 +430,7 @@ Public Class RPmTheoJansen
                 PSYMBOL(graph)
                 ' Refresh shows the frame, Sleep paces it, and DoEvents keeps the form responsive.
                 ' Buttons clicked meanwhile run their handlers inside this loop. They do nothing
-                ' then, because graphIsCreated stays False until P_RELEASE.
+                ' then, because graphIsReleased stays False until P_RELEASE.
                 PictureBox1.Refresh()
                 System.Threading.Thread.Sleep(10)
                 Application.DoEvents()
@@ -1187,7 +1187,7 @@ Public Class RPmTheoJansen
     End Sub              '
     ''' <summary>
     ''' Creates a fresh bitmap for each page, sized to PictureBox1's client area (1770 × 1100 as
-    ''' laid out), not to the form. Setting graphIsCreated to False marks a drawing in progress.
+    ''' laid out), not to the form. Setting graphIsReleased to False marks a drawing in progress.
     ''' </summary>
     Private Sub P_INITIALIZE()
         '仮想グラフィック領域イメージの定義
@@ -1196,20 +1196,20 @@ Public Class RPmTheoJansen
         PictureBox1.Image = New Bitmap(PictureBox1.ClientRectangle.Width, PictureBox1.ClientRectangle.Height)
         'Graphicsオブジェクトの生成
         graph = Graphics.FromImage(PictureBox1.Image)
-        graphIsCreated = False
+        graphIsReleased = False
     End Sub
     '
     Private Sub P_RELEASE()
-        ' Setting graphIsCreated to True marks the bitmap as finished. The buttons act only in
+        ' Setting graphIsReleased to True marks the bitmap as finished. The buttons act only in
         ' that state.
         graph.Dispose()
-        graphIsCreated = True
+        graphIsReleased = True
     End Sub
     '
     Private Sub Run_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Run.Click
         ' A click while a page or animation is still drawing is ignored, because the flag stays
         ' False until P_RELEASE.
-        If (graphIsCreated) Then
+        If (graphIsReleased) Then
             Call P_INITIALIZE()
             P_page = 1
             Call Exe()
@@ -1218,7 +1218,7 @@ Public Class RPmTheoJansen
     
 
     Private Sub NextP_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NextP.Click
-        If (graphIsCreated) Then
+        If (graphIsReleased) Then
             Call P_INITIALIZE()
             ' NextP and PrevP expect page 1 to have filled XJ and YJ already.
             P_page = 4
@@ -1231,7 +1231,7 @@ Public Class RPmTheoJansen
     End Sub
 
     Private Sub PrevP_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PrevP.Click
-        If (graphIsCreated) Then
+        If (graphIsReleased) Then
             Call P_INITIALIZE()
             P_page = 4
             LEGPOS = LEGPOS - 5
@@ -1240,7 +1240,7 @@ Public Class RPmTheoJansen
         End If
     End Sub
     Private Sub SaveG_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SaveG.Click
-        If (graphIsCreated) Then
+        If (graphIsReleased) Then
             'すぐにグラフィックがクリアされないように
             '表示中のBitmap(現在の描画内容)をファイルに書き出す。
             Dim myFile As String
@@ -1261,7 +1261,7 @@ Public Class RPmTheoJansen
         End If
     End Sub
     Private Sub PrintG_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PrintG.Click
-        If (graphIsCreated) Then
+        If (graphIsReleased) Then
             'PrintDocumentオブジェクトを作成
             Dim pd As New PrintDocument()
             'PrintPageイベントハンドラを追加する
@@ -1292,7 +1292,7 @@ Public Class RPmTheoJansen
     ''' 1, which reloads the files.
     ''' </summary>
     Private Sub Trajectory_Click(sender As Object, e As EventArgs) Handles Trajectory.Click
-        If (graphIsCreated) Then
+        If (graphIsReleased) Then
             Call P_INITIALIZE()
             P_page += 1
             If P_page >= 4 Then P_page = 1
@@ -1300,35 +1300,35 @@ Public Class RPmTheoJansen
         End If
     End Sub
     Private Sub MovieSL_Click(sender As Object, e As EventArgs) Handles MovieSL.Click
-        If (graphIsCreated) Then
+        If (graphIsReleased) Then
             Call P_INITIALIZE()
             P_page = 5
             Call Exe()
         End If
     End Sub
     Private Sub MovieDL_Click(sender As Object, e As EventArgs) Handles MovieDL.Click
-        If (graphIsCreated) Then
+        If (graphIsReleased) Then
             Call P_INITIALIZE()
             P_page = 6
             Call Exe()
         End If
     End Sub
     Private Sub MovieQL_Click(sender As Object, e As EventArgs) Handles MovieQL.Click
-        If (graphIsCreated) Then
+        If (graphIsReleased) Then
             Call P_INITIALIZE()
             P_page = 7
             Call Exe()
         End If
     End Sub
     Private Sub Relative_Click(sender As Object, e As EventArgs) Handles Relative.Click
-        If (graphIsCreated) Then
+        If (graphIsReleased) Then
             Call P_INITIALIZE()
             P_page = 8
             Call Exe()
         End If
     End Sub
     Private Sub Walking_Click(sender As Object, e As EventArgs) Handles Walking.Click
-        If (graphIsCreated) Then
+        If (graphIsReleased) Then
             Call P_INITIALIZE()
             P_page = 9
             Call Exe()

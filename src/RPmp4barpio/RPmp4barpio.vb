@@ -528,7 +528,7 @@ Public Class RPmp4barpio
     End Sub
     ''' <summary>
     ''' Replaces the picture box image with a blank bitmap of its client size and opens a Graphics
-    ''' on it. Clearing graphIsCreated blocks all button handlers until P_RELEASE.
+    ''' on it. Clearing graphIsReleased blocks all button handlers until P_RELEASE.
     ''' </summary>
     Private Sub P_INITIALIZE()
         '
@@ -537,19 +537,19 @@ Public Class RPmp4barpio
 
         '
         graph = Graphics.FromImage(PictureBox1.Image)
-        graphIsCreated = False
+        graphIsReleased = False
         '
     End Sub
     Private Sub P_RELEASE()
         '
         graph.Dispose()
         ' Setting this flag re-enables the buttons. It is set only when Exe finishes.
-        graphIsCreated = True
+        graphIsReleased = True
         '
     End Sub
 
     Private Sub Run_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Run.Click
-        If graphIsCreated Then
+        If graphIsReleased Then
             P_INITIALIZE()
             ' Forcing page 1 makes Run always reload the data file.
             P_page = 1
@@ -558,7 +558,7 @@ Public Class RPmp4barpio
     End Sub
 
     Private Sub NextP_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NextP.Click
-        If graphIsCreated Then
+        If graphIsReleased Then
 
             P_INITIALIZE()
             P_page += 1
@@ -570,7 +570,7 @@ Public Class RPmp4barpio
     End Sub
 
     Private Sub PrevP_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PrevP.Click
-        If graphIsCreated Then
+        If graphIsReleased Then
             P_INITIALIZE()
             P_page -= 1
             ' Pressing PrevP on page 1 stays on page 1, which rereads the file.
@@ -582,7 +582,7 @@ Public Class RPmp4barpio
     End Sub
 
     Private Sub SaveG_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SaveG.Click
-        If graphIsCreated Then
+        If graphIsReleased Then
             ' クリックでダイアログを表示
             Dim fName As String
             ' Cancel leaves without saving.
@@ -600,7 +600,7 @@ Public Class RPmp4barpio
     End Sub
 
     Private Sub PrintG_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PrintG.Click
-        If graphIsCreated Then
+        If graphIsReleased Then
             ' A new PrintDocument is made on each click. Its PrintPage handler draws the current
             ' bitmap.
             Dim pd As New System.Drawing.Printing.PrintDocument()

@@ -705,14 +705,14 @@ PEND:
     End Sub
 
     ''' <summary>
-    ''' A new bitmap the size of the picture box replaces the previous page. graphIsCreated is False
-    ''' while a page is being drawn.
+    ''' A new bitmap the size of the picture box replaces the previous page. graphIsReleased is
+    ''' False while a page is being drawn.
     ''' </summary>
     Private Sub P_INITIALIZE()
         PictureBox1.Image?.Dispose()
         PictureBox1.Image = New Bitmap(PictureBox1.ClientRectangle.Width, PictureBox1.ClientRectangle.Height)
         graph = Graphics.FromImage(PictureBox1.Image)
-        graphIsCreated = False
+        graphIsReleased = False
     End Sub
     ''' <summary>
     ''' Disposing the Graphics ends drawing on the bitmap. The flag then goes True, so Run, NextP,
@@ -720,11 +720,11 @@ PEND:
     ''' </summary>
     Private Sub P_RELEASE()
         graph.Dispose()
-        graphIsCreated = True
+        graphIsReleased = True
     End Sub
     Private Sub Run_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Run.Click
 
-        If graphIsCreated = True Then
+        If graphIsReleased = True Then
             Call P_INITIALIZE()
             ' Run always restarts at page 1, which is the only page that reads the data files.
             P_page = 1
@@ -733,9 +733,7 @@ PEND:
 
     End Sub
     Private Sub NextP_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NextP.Click
-        Dim savedGraph As Boolean
-        savedGraph = graphIsCreated
-        If savedGraph Then
+        If graphIsReleased Then
             Call P_INITIALIZE()
             P_page = P_page + 1
             ' Clamping keeps the page in the range 1 to Pagemax. Pressing NextP on the last page
@@ -746,7 +744,7 @@ PEND:
     End Sub
 
     Private Sub PrevP_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PrevP.Click
-        If graphIsCreated Then
+        If graphIsReleased Then
             Call P_INITIALIZE()
             P_page = P_page - 1
             ' Going back to page 1 rereads both data files.
@@ -757,7 +755,7 @@ PEND:
 
     Private Sub SaveG_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SaveG.Click
         Dim strfilename As String = Nothing
-        If graphIsCreated Then
+        If graphIsReleased Then
 
             If SaveFileDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
                 strfilename = SaveFileDialog1.FileName
@@ -775,7 +773,7 @@ PEND:
 
     Private Sub PrintG_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PrintG.Click
 
-        If graphIsCreated Then
+        If graphIsReleased Then
 
             Dim pd As New System.Drawing.Printing.PrintDocument
 

@@ -502,28 +502,28 @@ Public Class RPmquadleg
 
 
     ''' <summary>
-    ''' Each page gets a fresh bitmap and a Graphics on it; graphIsCreated is False while drawing is
-    ''' under way.
+    ''' Each page gets a fresh bitmap and a Graphics on it; graphIsReleased is False while drawing
+    ''' is under way.
     ''' </summary>
     Private Sub P_INITIALIZE() 'CLEAR PICTUREBOX1 AND INITIALIZE "GRAPH"
         PictureBox1.Image?.Dispose()
         PictureBox1.Image = New Bitmap(PictureBox1.ClientRectangle.Width, PictureBox1.ClientRectangle.Height)
         graph = Graphics.FromImage(PictureBox1.Image)
-        graphIsCreated = False
+        graphIsReleased = False
     End Sub
 
     ''' <summary>
     ''' Disposing the Graphics leaves the bitmap in PictureBox1.Image for saving and printing;
-    ''' graphIsCreated = True marks the drawing as finished.
+    ''' graphIsReleased = True marks the drawing as finished.
     ''' </summary>
     Private Sub P_RELEASE()
         graph.Dispose()
-        graphIsCreated = True
+        graphIsReleased = True
     End Sub
 
     Private Sub Run_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Run.Click
         ' Every button acts only after a page has finished and released its Graphics.
-        If graphIsCreated Then  'Check if a previous graph has been deleted for a new graph
+        If graphIsReleased Then  'Check if a previous graph has been deleted for a new graph
             P_INITIALIZE() 'Initialize graphic image
             P_page = 1
             Exe()
@@ -536,7 +536,7 @@ Public Class RPmquadleg
 
 
     Private Sub NextP_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NextP.Click
-        If graphIsCreated Then
+        If graphIsReleased Then
             Call P_INITIALIZE()
             P_page = 5
             LEGPOS = LEGPOS + 5
@@ -550,7 +550,7 @@ Public Class RPmquadleg
 
 
     Private Sub PrevP_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PrevP.Click
-        If graphIsCreated Then
+        If graphIsReleased Then
             Call P_INITIALIZE()
             P_page = 5
             LEGPOS = LEGPOS - 5
@@ -564,7 +564,7 @@ Public Class RPmquadleg
 
     Private Sub SaveG_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SaveG.Click
 
-        If graphIsCreated Then
+        If graphIsReleased Then
             Dim SAVENAME As String
             If SaveFileDialog1.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
                 SAVENAME = SaveFileDialog1.FileName
@@ -578,7 +578,7 @@ Public Class RPmquadleg
     End Sub
 
     Private Sub PrintG_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PrintG.Click
-        If graphIsCreated Then  'Check if a previous graph has been deleted for a new graph
+        If graphIsReleased Then  'Check if a previous graph has been deleted for a new graph
             Dim pd As New Drawing.Printing.PrintDocument
             AddHandler pd.PrintPage, AddressOf pd_PrintPage
             Dim printDialog1 As New PrintDialog()
@@ -598,7 +598,7 @@ Public Class RPmquadleg
 
 
     Private Sub Trajectory_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Trajectory.Click
-        If graphIsCreated Then
+        If graphIsReleased Then
             Call P_INITIALIZE()
             ' Cycles 1 → 2 → 3 → 4 → 1. Coming from page 5, 6 or 7 also restarts at 1, which rereads
             ' the data file.
@@ -613,7 +613,7 @@ Public Class RPmquadleg
 
 
     Private Sub Movie2L_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Movie2L.Click
-        If graphIsCreated Then
+        If graphIsReleased Then
             Call P_INITIALIZE()
             P_page = 6
             Call Exe()
@@ -621,7 +621,7 @@ Public Class RPmquadleg
     End Sub
 
     Private Sub Movie4L_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Movie4L.Click
-        If graphIsCreated Then
+        If graphIsReleased Then
             Call P_INITIALIZE()
             P_page = 7
             Call Exe()

@@ -632,7 +632,7 @@ label19:
     End Sub
     ''' <summary>
     ''' Creates a fresh bitmap for every page, sized to the client rectangle of PictureBox1, and
-    ''' binds graph to it. graphIsCreated stays False until P_RELEASE finishes the page.
+    ''' binds graph to it. graphIsReleased stays False until P_RELEASE finishes the page.
     ''' </summary>
     Private Sub P_INITIALIZE()
         'Bitmap(cnvBMP)の'設定
@@ -640,16 +640,16 @@ label19:
         PictureBox1.Image = New Bitmap(PictureBox1.ClientRectangle.Width, PictureBox1.ClientRectangle.Height)
         'graph変数をcnvBMPに結びつける．
         graph = Graphics.FromImage(PictureBox1.Image)
-        graphIsCreated = False
+        graphIsReleased = False
     End Sub
     Private Sub P_RELEASE()
         graph.Dispose()
-        graphIsCreated = True
+        graphIsReleased = True
     End Sub
     Private Sub Run_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Run.Click
-        ' Run acts only while graphIsCreated is True, which P_RELEASE sets after each finished
+        ' Run acts only while graphIsReleased is True, which P_RELEASE sets after each finished
         ' page. Run always restarts at page 1 so that the data file is read again.
-        If graphIsCreated = True Then GoTo label1
+        If graphIsReleased = True Then GoTo label1
         GoTo label2
 label1:
         ' 加
@@ -661,7 +661,7 @@ label2:
     End Sub
 
     Private Sub NextP_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NextP.Click
-        If graphIsCreated = True Then GoTo label1
+        If graphIsReleased = True Then GoTo label1
         GoTo label2
 label1:
         ' 加
@@ -691,7 +691,7 @@ label2:
     ''' whatever extension the user types.
     ''' </summary>
     Private Sub SaveG_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SaveG.Click
-        If graphIsCreated = True Then GoTo label1
+        If graphIsReleased = True Then GoTo label1
         GoTo label2
 label1:
         Dim fileName As String = ""
@@ -709,7 +709,7 @@ label2:
 
     Private Sub PrintG_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PrintG.Click
 
-        If graphIsCreated = True Then GoTo label1
+        If graphIsReleased = True Then GoTo label1
         GoTo label2
 label1:
         ' A new PrintDocument is created for each click. Its page is printed only if the dialog

@@ -13,7 +13,7 @@ Public Partial Module Module1
     Public XPOLYGON(1010) As Double
     Public YPOLYGON(1010) As Double
     Public ZPOLYGON(1010) As Double
-    Public graphIsCreated As Boolean = True
+    Public graphIsReleased As Boolean = True
     Public graph As Graphics
 
 
@@ -179,7 +179,7 @@ Public Partial Module Module1
         PXSYMBOL = 0
         PYSYMBOL = 0
         SYMBOL = " "
-        graphIsCreated = False
+        graphIsReleased = False
 
     End Sub
 
