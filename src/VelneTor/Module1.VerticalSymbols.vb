@@ -10,8 +10,8 @@ Partial Module Module1
         SUP = False : SUB1 = False : ZURE = False
         Dim JPN As Boolean
         JPN = False
-        Dim SPACES As Boolean
-        SPACES = False
+        Dim SUPSTARTED As Boolean
+        SUPSTARTED = False
         Dim BFONT, KFONT As Font
         BFONT = New Font("MSゴシック", 12)
         KFONT = New Font("MSゴシック", 8)
@@ -54,7 +54,7 @@ Partial Module Module1
                     If MOJI = "r" Then PY = PY - SPCZ
                     If MOJI = "I" Then PY = PY - SPCZ
                     TPY = Int(PY)
-                    Dim WI, WJ, WK, WZ As Object
+                    Dim WI As Object
                     WI = graph.MeasureString(MOJI, BFONT)
                     ' After the -90 rotation the text extends upward from the origin, so
                     ' offsetting by half its width centres it on TPY. The two lines after drawing
@@ -84,7 +84,7 @@ Partial Module Module1
                 End If
                 If SUP Then
                     TPY = Int(PY)
-                    Dim WI, WJ, WK, WZ As Object
+                    Dim WJ As Object
                     WJ = graph.MeasureString(MOJI, KFONT)
                     graph.TranslateTransform(ZPX, TPY + WJ.Width / 2)
                     graph.RotateTransform(-90)
@@ -98,7 +98,7 @@ Partial Module Module1
                 End If
                 If SUB1 Then
                     TPY = Int(PY)
-                    Dim WI, WJ, WK, WZ As Object
+                    Dim WK As Object
                     WK = graph.MeasureString(MOJI, KFONT)
                     graph.TranslateTransform(SPX, TPY + WK.Width / 2)
                     graph.RotateTransform(-90)
@@ -115,7 +115,7 @@ Partial Module Module1
                     ' one before it.
                     If JPN Then PY = PY + SPCJ Else PY = PY + SPC
                     TPY = Int(PY)
-                    Dim WI, WJ, WK, WZ As Object
+                    Dim WZ As Object
                     WZ = graph.MeasureString(MOJI, BFONT)
                     graph.TranslateTransform(BPX, TPY + WZ.Width / 2)
                     graph.RotateTransform(-90)
@@ -129,13 +129,13 @@ Partial Module Module1
                 End If
             End If
             If MOJI = "^" Then
-                If SPACES Then ZURE = True : SUP = False : SUB1 = False Else SPACES = True : ZURE = False : SUP = True : SUB1 = False
+                If SUPSTARTED Then ZURE = True : SUP = False : SUB1 = False Else SUPSTARTED = True : ZURE = False : SUP = True : SUB1 = False
             End If
             If MOJI = "_" Then ZURE = False : SUP = False : SUB1 = True
             If MOJI = "@" Then
                 ' This lift is in pixels and does not scale with P_SCF.
                 If SUP Then PY = PY - 5
-                ZURE = False : SUP = False : SUB1 = False : SPACES = False
+                ZURE = False : SUP = False : SUB1 = False : SUPSTARTED = False
             End If
         Next I
         BFONT.Dispose()
