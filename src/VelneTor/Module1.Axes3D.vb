@@ -12,7 +12,7 @@ Partial Module Module1
 
 		'  DRAW COORDINATE AXIS
 
-		Dim GRAPHICS As System.Drawing.Pen = New System.Drawing.Pen(System.Drawing.Color.Black, 1)
+		Dim APEN As New Pen(Color.Black, 1)
 
 		Dim N, I, J, NDCSV As Integer
 
@@ -28,8 +28,6 @@ Partial Module Module1
 
 		Dim D, E, F, G As Double
 
-		Dim XSF03, YSF03, ZSF03 As Double
-
 		Dim XINC, YINC, ZINC As Double
 
 		XS = P_XS
@@ -44,7 +42,7 @@ Partial Module Module1
 		N = Int(P_H - P_YORG - P3D_M21 * XS - P3D_M22 * YS - P3D_M23 * ZS)
 		I = Int(P_XORG + P3D_M11 * XF + P3D_M12 * YS + P3D_M13 * ZS)
 		NDCSV = Int(P_H - P_YORG - P3D_M21 * XF - P3D_M22 * YS - P3D_M23 * ZS)
-		graph.DrawLine(GRAPHICS, J, N, I, NDCSV)
+		graph.DrawLine(APEN, J, N, I, NDCSV)
 
 		XS = XF
 		' The arrowhead barbs go back 0.35*P_SCF along the axis and 0.2*P_SCF to each side in Y.
@@ -55,14 +53,14 @@ Partial Module Module1
 		N = Int(P_H - P_YORG - P3D_M21 * XS - P3D_M22 * YS - P3D_M23 * ZS)
 		I = Int(P_XORG + P3D_M11 * XF + P3D_M12 * SL + P3D_M13 * ZS)
 		NDCSV = Int(P_H - P_YORG - P3D_M21 * XF - P3D_M22 * SL - P3D_M23 * ZS)
-		graph.DrawLine(GRAPHICS, J, N, I, NDCSV)
+		graph.DrawLine(APEN, J, N, I, NDCSV)
 
 
 		SL = YS + 0.2 * P_SCF
 
 		I = Int(P_XORG + P3D_M11 * XF + P3D_M12 * SL + P3D_M13 * ZS)
 		NDCSV = Int(P_H - P_YORG - P3D_M21 * XF - P3D_M22 * SL - P3D_M23 * ZS)
-		graph.DrawLine(GRAPHICS, J, N, I, NDCSV)
+		graph.DrawLine(APEN, J, N, I, NDCSV)
 
 		SL = YS + 0.25 * P_SCF
 		SK = ZS + 0.25 * P_SCF
@@ -76,11 +74,11 @@ Partial Module Module1
 			N = Int(P_H - P_YORG - P3D_M21 * XD - P3D_M22 * YS - P3D_M23 * ZS)
 			I = Int(P_XORG + P3D_M11 * XD + P3D_M12 * SL + P3D_M13 * ZS)
 			NDCSV = Int(P_H - P_YORG - P3D_M21 * XD - P3D_M22 * SL - P3D_M23 * ZS)
-			graph.DrawLine(GRAPHICS, J, N, I, NDCSV)
+			graph.DrawLine(APEN, J, N, I, NDCSV)
 
 			I = Int(P_XORG + P3D_M11 * XD + P3D_M12 * YS + P3D_M13 * SK)
 			NDCSV = Int(P_H - P_YORG - P3D_M21 * XD - P3D_M22 * YS - P3D_M23 * SK)
-			graph.DrawLine(GRAPHICS, J, N, I, NDCSV)
+			graph.DrawLine(APEN, J, N, I, NDCSV)
 
 		Next K
 
@@ -94,7 +92,7 @@ Partial Module Module1
 		N = Int(P_H - P_YORG - P3D_M21 * XD - P3D_M22 * YS - P3D_M23 * ZS)
 		I = Int(P_XORG + P3D_M11 * XD + P3D_M12 * YF + P3D_M13 * ZS)
 		NDCSV = Int(P_H - P_YORG - P3D_M21 * XD - P3D_M22 * YF - P3D_M23 * ZS)
-		graph.DrawLine(GRAPHICS, J, N, I, NDCSV)
+		graph.DrawLine(APEN, J, N, I, NDCSV)
 
 		YS = YF
 		YF = YS - 0.35 * P_SCF
@@ -104,13 +102,13 @@ Partial Module Module1
 		N = Int(P_H - P_YORG - P3D_M21 * XD - P3D_M22 * YS - P3D_M23 * ZS)
 		I = Int(P_XORG + P3D_M11 * SL + P3D_M12 * YF + P3D_M13 * ZS)
 		NDCSV = Int(P_H - P_YORG - P3D_M21 * SL - P3D_M22 * YF - P3D_M23 * ZS)
-		graph.DrawLine(GRAPHICS, J, N, I, NDCSV)
+		graph.DrawLine(APEN, J, N, I, NDCSV)
 
 		SL = XD + 0.2 * P_SCF
 
 		I = Int(P_XORG + P3D_M11 * SL + P3D_M12 * YF + P3D_M13 * ZS)
 		NDCSV = Int(P_H - P_YORG - P3D_M21 * SL - P3D_M22 * YF - P3D_M23 * ZS)
-		graph.DrawLine(GRAPHICS, J, N, I, NDCSV)
+		graph.DrawLine(APEN, J, N, I, NDCSV)
 
 		SL = XD + 0.25 * P_SCF
 		SK = ZS + 0.25 * P_SCF
@@ -123,11 +121,11 @@ Partial Module Module1
 			N = Int(P_H - P_YORG - P3D_M21 * XS - P3D_M22 * YD - P3D_M23 * ZS)
 			I = Int(P_XORG + P3D_M11 * SL + P3D_M12 * YD + P3D_M13 * ZS)
 			NDCSV = Int(P_H - P_YORG - P3D_M21 * SL - P3D_M22 * YD - P3D_M23 * ZS)
-			graph.DrawLine(GRAPHICS, J, N, I, NDCSV)
+			graph.DrawLine(APEN, J, N, I, NDCSV)
 
 			I = Int(P_XORG + P3D_M11 * XD + P3D_M12 * YD + P3D_M13 * SK)
 			NDCSV = Int(P_H - P_YORG - P3D_M21 * XD - P3D_M22 * YD - P3D_M23 * SK)
-			graph.DrawLine(GRAPHICS, J, N, I, NDCSV)
+			graph.DrawLine(APEN, J, N, I, NDCSV)
 
 		Next L
 
@@ -140,7 +138,7 @@ Partial Module Module1
 		N = Int(P_H - P_YORG - P3D_M21 * XD - P3D_M22 * YD - P3D_M23 * ZS)
 		I = Int(P_XORG + P3D_M11 * XD + P3D_M12 * YD + P3D_M13 * ZF)
 		NDCSV = Int(P_H - P_YORG - P3D_M21 * XD - P3D_M22 * YD - P3D_M23 * ZF)
-		graph.DrawLine(GRAPHICS, J, N, I, NDCSV)
+		graph.DrawLine(APEN, J, N, I, NDCSV)
 
 		J = I
 		N = NDCSV
@@ -148,11 +146,11 @@ Partial Module Module1
 		I = J - 6
 		NDCSV = N + 17
 
-		graph.DrawLine(GRAPHICS, J, N, I, NDCSV)
+		graph.DrawLine(APEN, J, N, I, NDCSV)
 
 		I = J + 6
 
-		graph.DrawLine(GRAPHICS, J, N, I, NDCSV)
+		graph.DrawLine(APEN, J, N, I, NDCSV)
 
 		SL = P_XS + 0.25 * P_SCF
 		YS = P_YS + 0.25 * P_SCF
@@ -166,11 +164,11 @@ Partial Module Module1
 
 			I = Int(P_XORG + P3D_M11 * SL + P3D_M12 * YD + P3D_M13 * ZD)
 			NDCSV = Int(P_H - P_YORG - P3D_M21 * SL - P3D_M22 * YD - P3D_M23 * ZD)
-			graph.DrawLine(GRAPHICS, J, N, I, NDCSV)
+			graph.DrawLine(APEN, J, N, I, NDCSV)
 
 			I = Int(P_XORG + P3D_M11 * XD + P3D_M12 * YS + P3D_M13 * ZD)
 			NDCSV = Int(P_H - P_YORG - P3D_M21 * XD - P3D_M22 * YS - P3D_M23 * ZD)
-			graph.DrawLine(GRAPHICS, J, N, I, NDCSV)
+			graph.DrawLine(APEN, J, N, I, NDCSV)
 
 		Next M
 
@@ -180,11 +178,8 @@ Partial Module Module1
 		F = Abs(XMAXPLOT)
 
 		D = F
-		XSF03 = XMAXPLOT
 		If E > F Then
 			D = E
-			XSF03 = XMINPLOT
-
 		End If
 
 		P_NCA = 0
@@ -274,11 +269,8 @@ Partial Module Module1
 
 		D = F
 
-		YSF03 = YMAXPLOT
-
 		If E > D Then
 			D = E
-			YSF03 = YMINPLOT
 		End If
 
 		P_NCA = 0
@@ -353,11 +345,8 @@ Partial Module Module1
 		F = Abs(ZMAXPLOT)
 		G = F
 
-		ZSF03 = ZMAXPLOT
-
 		If E > F Then
 			G = E
-			ZSF03 = ZMINPLOT
 		End If
 
 		P_NCA = 0
@@ -434,7 +423,7 @@ Partial Module Module1
 
 		GSYMBOLV(graph)
 
-		GRAPHICS.Dispose()
+		APEN.Dispose()
 	End Sub
 
 End Module

@@ -56,16 +56,13 @@ Partial Module Module1
     Sub AXISNX(ByVal graph As Object)
 
         Dim XXA, XA, XL As Double
-        Dim LI, LFA, XXMAX As Double
+        Dim LI, LFA As Double
         Dim XNMAX As Double
         Dim LNA, i, NDC As Integer
         XNMAX = Math.Abs(XMINPLOT)
         XXA = Math.Abs(XMAXPLOT)
         If XNMAX > XXA Then
             XXA = XNMAX
-            XXMAX = XMINPLOT
-        Else
-            XXMAX = XMAXPLOT
         End If
         P_NCA = 0
         P_NDC = NDXPLOT
@@ -128,15 +125,12 @@ Partial Module Module1
 
         Dim LNAX, XL As Double
         Dim YA, LI, XA As Double
-        Dim YMAX, YYA As Double
+        Dim YYA As Double
         Dim YA1, LNA, i, NDC As Integer
         YA = Math.Abs(YMINPLOT)
         YYA = Math.Abs(YMAXPLOT)
         If YA > YYA Then
             YYA = YA
-            YMAX = YMINPLOT
-        Else
-            YMAX = YMAXPLOT
         End If
         P_NCA = 0
         P_NDC = NDYPLOT
@@ -193,7 +187,7 @@ Partial Module Module1
         Dim XXA As Double
         Dim IX0APLOT, I0, I1, I2, i, NDC, YA1, LNA As Integer
         Dim OC, XMINS, YA, YXT, LI, LFA As Double
-        Dim XYA, YYMAX As Double
+        Dim XYA As Double
         Dim APEN As New Pen(Color.Black, 1)
 
         XMINS = X0APLOT * P_SCF + P_X0
@@ -222,10 +216,8 @@ Partial Module Module1
         XXA = Math.Abs(YMINPLOT)
         OC = Math.Abs(YMAXPLOT)
         YXT = OC
-        YYMAX = YMAXPLOT
         If XXA > YXT Then
             YXT = XXA
-            YYMAX = YMINPLOT
         End If
         P_NCA = 0
         P_NDC = NDYPLOT

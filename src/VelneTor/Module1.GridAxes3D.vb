@@ -18,12 +18,9 @@ Partial Module Module1
         XMIN = Math.Abs(XMINPLOT)
         XMAX = Math.Abs(XMAXPLOT)
         XMAGN = XMAX
-        Dim XNMAX As Double
-        XNMAX = XMAXPLOT
         ' SCALE COMES FROM THE LARGER ABSOLUTE LIMIT. -50000 TO 200 USES 50000.
         If XMIN > XMAX Then
             XMAGN = XMIN
-            XNMAX = XMINPLOT
         End If
         ' RESET FOR EACH AXIS SO ONE AXIS'S MARKER DOES NOT CARRY OVER TO THE NEXT.
         P_NCA = 0
@@ -95,11 +92,8 @@ Partial Module Module1
         YMIN = Math.Abs(YMINPLOT)
         YMAX = Math.Abs(YMAXPLOT)
         YMAGN = YMAX
-        Dim YNMAX As Double
-        YNMAX = YMAXPLOT
         If YMIN > YMAX Then
             YMAGN = YMIN
-            YNMAX = YMINPLOT
         End If
         P_NCA = 0
         P_NDC = NDYPLOT
@@ -156,11 +150,8 @@ Partial Module Module1
         ZMIN = Math.Abs(ZMINPLOT)
         ZMAX = Math.Abs(ZMAXPLOT)
         ZMAGN = ZMAX
-        Dim ZNMAX As Double
-        ZNMAX = ZMAXPLOT
         If ZMIN > ZMAX Then
             ZMAGN = ZMIN
-            ZNMAX = ZMINPLOT
         End If
         P_NCA = 0
         P_NDC = NDZPLOT

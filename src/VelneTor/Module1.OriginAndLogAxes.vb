@@ -7,73 +7,73 @@ Partial Module Module1
     ''' rows as P_H minus the value. The graph parameter shadows the module-level field.
     ''' </summary>
     Public Sub ORGAXES(ByVal graph)
-        Dim ypen1 As New Pen(Color.Black, 1)
-        Dim xaxep, yaxep, y5p, x5p, y06p As Integer
+        Dim APEN As New Pen(Color.Black, 1)
+        Dim IX1, IX2, IY1, IY2 As Integer
         ' Ticks cross the X axis when the Y range spans zero; otherwise they stand on one side of
         ' it only.
         If YMINPLOT < 0 And YMAXPLOT > 0 Then
-            y5p = Int(P_H - P_Y0 + 0.07 * P_SCF)
-            y06p = Int(P_H - P_Y0 - 0.07 * P_SCF)
+            IY1 = Int(P_H - P_Y0 + 0.07 * P_SCF)
+            IY2 = Int(P_H - P_Y0 - 0.07 * P_SCF)
         ElseIf YMAXPLOT > 0 Then
-            y5p = Int(P_H - P_Y0 - 0.15 * P_SCF)
-            y06p = Int(P_H - P_Y0)
+            IY1 = Int(P_H - P_Y0 - 0.15 * P_SCF)
+            IY2 = Int(P_H - P_Y0)
         Else
-            y5p = Int(P_H - P_Y0)
-            y06p = Int(P_H - P_Y0 + 0.15 * P_SCF)
+            IY1 = Int(P_H - P_Y0)
+            IY2 = Int(P_H - P_Y0 + 0.15 * P_SCF)
         End If
         Dim J As Integer
         For J = 0 To NXPLOT
-            xaxep = Int(P_XS + J * P_XD)
-            graph.DrawLine(ypen1, xaxep, y5p, xaxep, y06p)
+            IX1 = Int(P_XS + J * P_XD)
+            graph.DrawLine(APEN, IX1, IY1, IX1, IY2)
         Next J
-        y5p = Int(P_H - P_Y0)
-        xaxep = Int(P_XS)
+        IY1 = Int(P_H - P_Y0)
+        IX1 = Int(P_XS)
         ' When both ranges go negative, the X axis starts 0.45*P_SCF left of the plot start so it
         ' runs past the Y axis.
-        If YMINPLOT < 0 And XMINPLOT < 0 Then xaxep = Int(P_XS - 0.45 * P_SCF)
-        x5p = Int(P_XS + P_XL + 0.45 * P_SCF)
-        graph.DrawLine(ypen1, xaxep, y5p, x5p, y5p)
-        xaxep = x5p
+        If YMINPLOT < 0 And XMINPLOT < 0 Then IX1 = Int(P_XS - 0.45 * P_SCF)
+        IX2 = Int(P_XS + P_XL + 0.45 * P_SCF)
+        graph.DrawLine(APEN, IX1, IY1, IX2, IY1)
+        IX1 = IX2
         ' Arrowhead at the tip: two short strokes back to 0.12*P_SCF above and below the axis.
-        x5p = Int(P_XS + P_XL + 0.1 * P_SCF)
-        y06p = Int(P_H - P_Y0 - 0.12 * P_SCF)
-        graph.DrawLine(ypen1, xaxep, y5p, x5p, y06p)
-        y06p = Int(P_H - P_Y0 + 0.12 * P_SCF)
-        graph.DrawLine(ypen1, xaxep, y5p, x5p, y06p)
+        IX2 = Int(P_XS + P_XL + 0.1 * P_SCF)
+        IY2 = Int(P_H - P_Y0 - 0.12 * P_SCF)
+        graph.DrawLine(APEN, IX1, IY1, IX2, IY2)
+        IY2 = Int(P_H - P_Y0 + 0.12 * P_SCF)
+        graph.DrawLine(APEN, IX1, IY1, IX2, IY2)
         ' Ticks cross the Y axis when the X range spans zero.
         If XMINPLOT < 0 And XMAXPLOT > 0 Then
-            xaxep = Int(P_X0 + 0.07 * P_SCF)
-            x5p = Int(P_X0 - 0.07 * P_SCF)
+            IX1 = Int(P_X0 + 0.07 * P_SCF)
+            IX2 = Int(P_X0 - 0.07 * P_SCF)
         ElseIf XMAXPLOT > 0 Then
-            xaxep = Int(P_X0)
-            x5p = Int(P_X0 + 0.15 * P_SCF)
+            IX1 = Int(P_X0)
+            IX2 = Int(P_X0 + 0.15 * P_SCF)
         Else
-            xaxep = Int(P_X0 - 0.15 * P_SCF)
-            x5p = Int(P_X0)
+            IX1 = Int(P_X0 - 0.15 * P_SCF)
+            IX2 = Int(P_X0)
         End If
         Dim I As Integer
         For I = 0 To NYPLOT
-            yaxep = Int(P_H - P_YS - I * P_YD)
-            graph.DrawLine(ypen1, xaxep, yaxep, x5p, yaxep)
+            IY1 = Int(P_H - P_YS - I * P_YD)
+            graph.DrawLine(APEN, IX1, IY1, IX2, IY1)
         Next I
-        xaxep = Int(P_X0)
-        yaxep = Int(P_H - P_YS)
+        IX1 = Int(P_X0)
+        IY1 = Int(P_H - P_YS)
         ' When X goes negative, the Y axis starts 0.45*P_SCF below the plot start.
-        If XMINPLOT < 0 Then yaxep = Int(P_H - P_YS + 0.45 * P_SCF)
-        y06p = Int(P_H - P_YS - P_YL - 0.45 * P_SCF)
-        graph.DrawLine(ypen1, xaxep, yaxep, xaxep, y06p)
-        yaxep = y06p
-        xaxep = Int(P_X0)
-        x5p = Int(P_X0 - 0.12 * P_SCF)
-        y06p = Int(P_H - P_YS - P_YL - 0.05 * P_SCF)
-        graph.DrawLine(ypen1, xaxep, yaxep, x5p, y06p)
-        x5p = Int(P_X0 + 0.12 * P_SCF)
-        graph.DrawLine(ypen1, xaxep, yaxep, x5p, y06p)
+        If XMINPLOT < 0 Then IY1 = Int(P_H - P_YS + 0.45 * P_SCF)
+        IY2 = Int(P_H - P_YS - P_YL - 0.45 * P_SCF)
+        graph.DrawLine(APEN, IX1, IY1, IX1, IY2)
+        IY1 = IY2
+        IX1 = Int(P_X0)
+        IX2 = Int(P_X0 - 0.12 * P_SCF)
+        IY2 = Int(P_H - P_YS - P_YL - 0.05 * P_SCF)
+        graph.DrawLine(APEN, IX1, IY1, IX2, IY2)
+        IX2 = Int(P_X0 + 0.12 * P_SCF)
+        graph.DrawLine(APEN, IX1, IY1, IX2, IY2)
         Dim XP, YP As Double, N As Integer
         ' The factor is based on whichever X limit has the larger magnitude.
         XP = Math.Abs(XMINPLOT) : YP = Math.Abs(XMAXPLOT)
-        Dim DV As Double = YP : Dim SAB As Double = XMAXPLOT
-        If XP > DV Then DV = XP : SAB = XMINPLOT
+        Dim DV As Double = YP
+        If XP > DV Then DV = XP
         ' P_NDC must be set before PNUMCHK runs in the label loop.
         P_NCA = 0 : P_NDC = NDXPLOT
         ' P_LD must already hold the natural log of 10, so the quotient is log10 and Int floors
@@ -146,8 +146,8 @@ Partial Module Module1
         End If
         P_XSTR = XSTR : P_YSTR = YSTR
         Call GSYMBOL(graph)
-        XP = Math.Abs(YMINPLOT) : YP = Math.Abs(YMAXPLOT) : DV = YP : SAB = YMAXPLOT
-        If XP > DV Then DV = XP : SAB = YMINPLOT
+        XP = Math.Abs(YMINPLOT) : YP = Math.Abs(YMAXPLOT) : DV = YP
+        If XP > DV Then DV = XP
         ' Reset so the X factor does not carry over to the Y labels.
         P_NCA = 0 : P_NDC = NDYPLOT
         If DV < 0.001 Or DV >= 10000 Then
@@ -195,7 +195,7 @@ Partial Module Module1
         End If
         P_XSTR = XSTR : P_YSTR = YSTR
         Call GSYMBOLV(graph)
-        ypen1.Dispose()
+        APEN.Dispose()
     End Sub
     Public Sub LNAXES(ByVal graph)
         ' Grids are drawn first so the labels paint over grid lines.
