@@ -264,8 +264,8 @@ Partial Module Module1
         P_CNM = Str(NDC)
         P_LNM = Len(P_CNM)
         If NDC > 0 Then P_CNM = Right(P_CNM, P_LNM - 1)
-        I2 = Int(I2 + 25)
-        I0 = Int(I0 + 5)
+        I2 = I2 + 25
+        I0 = I0 + 5
         P_XSTR = I2
         P_YSTR = I0
         D_SYMBOL = P_CNM

@@ -12,7 +12,7 @@ Partial Module Module1
     ''' </summary>
     Public Sub WLINE3D(ByVal graph)
         P_PSELECTION()
-        Dim krt, L1, L2, n1, n2 As Integer
+        Dim L1, XA, YA, XB, YB As Integer
         Dim LT1 As Double = 18
         Dim LT2 As Double = 5
         Dim LT3 As Double = 5
@@ -39,10 +39,10 @@ Partial Module Module1
         xx = P_XORG + P3D_M11 * x1 + P3D_M12 * y1 + P3D_M13 * z1
         yy = P_YORG + P3D_M21 * x1 + P3D_M22 * y1 + P3D_M23 * z1
 
-        n1 = Int(xx)
+        XA = Int(xx)
         ' Int rounds down, so -2.5 becomes -3; subtracting from P_H flips y because screen y grows
         ' downward.
-        n2 = Int(P_H - yy)
+        YA = Int(P_H - yy)
         ' The first segment joins point 1 to itself and has zero length.
         For L1 = 1 To NDPLOT
             x2 = (XPLOT(L1) - XMINPLOT) * P_XRA * P_SCF + P_XS
@@ -55,13 +55,13 @@ Partial Module Module1
             ' the scale.
             LAST = System.Math.Sqrt((xx2 - xx) ^ 2 + (yy2 - yy) ^ 2)
             DIST = DIST + LAST
-            L2 = Int(xx2)
-            krt = Int(P_H - yy2)
+            XB = Int(xx2)
+            YB = Int(P_H - yy2)
             ' Sections switch only at whole segments; a segment crossing a section boundary is
             ' never split.
             If IT = 1 And DIST < LT1 Then
                 'In the first section draw a line.
-                graph.DrawLine(P_PKIND, n1, n2, L2, krt)
+                graph.DrawLine(P_PKIND, XA, YA, XB, YB)
             ElseIf IT = 1 And DIST >= LT1 Then
                 IT = 2
                 ' The segment that ends a section counts toward the next one, so DIST restarts at
@@ -75,10 +75,10 @@ Partial Module Module1
                 DIST = LAST
 
                 ' The segment that ends a gap is drawn as the first piece of the next dash.
-                graph.DrawLine(P_PKIND, n1, n2, L2, krt)
+                graph.DrawLine(P_PKIND, XA, YA, XB, YB)
 
             ElseIf IT = 3 And DIST < LT3 Then
-                graph.DrawLine(P_PKIND, n1, n2, L2, krt)
+                graph.DrawLine(P_PKIND, XA, YA, XB, YB)
             ElseIf IT = 3 And DIST >= LT3 Then
                 IT = 4
                 DIST = LAST
@@ -88,10 +88,10 @@ Partial Module Module1
                 IT = 5
                 DIST = LAST
 
-                graph.DrawLine(P_PKIND, n1, n2, L2, krt)
+                graph.DrawLine(P_PKIND, XA, YA, XB, YB)
 
             ElseIf IT = 5 And DIST < LT5 Then
-                graph.DrawLine(P_PKIND, n1, n2, L2, krt)
+                graph.DrawLine(P_PKIND, XA, YA, XB, YB)
             ElseIf IT = 5 And DIST >= LT5 Then
                 IT = 6
                 DIST = LAST
@@ -101,7 +101,7 @@ Partial Module Module1
                 IT = 1
                 DIST = LAST
 
-                graph.DrawLine(P_PKIND, n1, n2, L2, krt)
+                graph.DrawLine(P_PKIND, XA, YA, XB, YB)
 
             Else
             End If
@@ -109,8 +109,8 @@ Partial Module Module1
             ' This segment's end starts the next one, whether or not it was drawn.
             xx = xx2
             yy = yy2
-            n1 = L2
-            n2 = krt
+            XA = XB
+            YA = YB
         Next L1
 
     End Sub

@@ -20,10 +20,10 @@ Partial Module Module1
             ' Exponent 0 is labelled " 1" because 10^0 is 1, so no "10" with an exponent is drawn
             ' for it.
             If YNINTEGER = 0 Then
-                D_SYMBOL = ("" & " 1")
+                D_SYMBOL = " 1"
                 DSYMBOL(graph) ' Draws label
             Else
-                D_SYMBOL = ("" & "10") 'Labels numbers
+                D_SYMBOL = "10" 'Labels numbers
                 DSYMBOL(graph) ' Draws label
                 P_XSTR = P_XSTR + 15
                 P_YSTR = P_YSTR + 5
@@ -82,7 +82,6 @@ Partial Module Module1
         Dim PSTYLE As Integer 'pen style for plotting
         Dim LINESTYLE As Integer
 
-        '''''''''''''''''''''''''''''''''''''''''''''LINE STUFF HERE'''''''''''''''''''''''''''''''''''''''''''''''''''''''
         ' *** Straight Line segments ***
         Dim I As Integer
 

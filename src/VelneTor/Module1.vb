@@ -23,7 +23,7 @@ Public Partial Module Module1
     Public P_LD As Double = Math.Log(10.0)
     Public P_page As Integer
 
-    Public PAI As Double = 3.141592653589793
+    Public PAI As Double = Math.PI
     Public PAI2 As Double = PAI * 2
     Public DR As Double = PAI / 180.0#
     Public RD As Double = 180.0# / PAI
