@@ -938,6 +938,6 @@ NEXTP1:
 
     Private Sub pd_PrintPage(ByVal sender As System.Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs)
         ' Only one page is printed, since HasMorePages is left False.
-        e.Graphics.DrawImage((PictureBox1.Image), 0, 0)
+        e.Graphics.DrawImage(PictureBox1.Image, 0, 0)
     End Sub
 End Class

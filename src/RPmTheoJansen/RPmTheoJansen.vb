@@ -12,7 +12,7 @@ Public Class RPmTheoJansen
     Dim DYA(0 To 362) As Double, DDYA(0 To 362) As Double
     Dim XAA(0 To 4, 0 To 362) As Double, YAA(0 To 4, 0 To 362) As Double
     Dim XAB(0 To 4, 0 To 362) As Double, YAB(0 To 4, 0 To 362) As Double
-    Dim XORG(0 To 362), YORG(0 To 3612), PHD(0 To 362)
+    Dim XORG(0 To 362), YORG(0 To 362), PHD(0 To 362)
     Dim XJ(0 To 362, 0 To 11) As Double, YJ(0 To 362, 0 To 11) As Double
     Dim X(0 To 11) As Double, Y(0 To 11) As Double, L(0 To 7) As Double
     Dim GSI(0 To 4) As Double, ETA(0 To 4) As Double
@@ -36,7 +36,7 @@ Public Class RPmTheoJansen
     ''' the last page-1 run loaded.
     ''' </summary>
     Private Sub Exe()
-        Dim PAI5, THET, PHI, XCHG As Double
+        Dim C1, S1, PHI, XCHG As Double
         Dim i, IJ, j, K, LL, M, NN As Integer
 
         Try
@@ -138,11 +138,11 @@ Public Class RPmTheoJansen
                 Else
                     PHI = -Math.Atan((YAA(2, i) - YAA(3, i)) / (XAA(2, i) - XAA(3, i)))
                 End If
-                PAI5 = Math.Cos(PHI)
-                THET = Math.Sin(PHI)
+                C1 = Math.Cos(PHI)
+                S1 = Math.Sin(PHI)
                 For j = 0 To 3
-                    XAB(j, i) = PAI5 * XAA(j, i) - THET * YAA(j, i)
-                    YAB(j, i) = THET * XAA(j, i) + PAI5 * YAA(j, i)
+                    XAB(j, i) = C1 * XAA(j, i) - S1 * YAA(j, i)
+                    YAB(j, i) = S1 * XAA(j, i) + C1 * YAA(j, i)
                 Next j
                 If (i < 181) Then
                     NN = 1
@@ -237,7 +237,6 @@ Public Class RPmTheoJansen
             SYMBOL = "Locus of foot"
             PSYMBOL(graph)
 
-            'Scale set
             'Scale set
             X0PLOT = 2
             Y0PLOT = -0.5
@@ -618,7 +617,6 @@ Public Class RPmTheoJansen
             SYMBOL = "Motion of 4 feet (Walking direction:+X)"
             PSYMBOL(graph)
 
-            'Scale set
             'Scale set
             X0PLOT = 2
             Y0PLOT = 9.5

@@ -47,7 +47,7 @@ Public Class RPmp4barpio
         Dim SNO As Double
         Dim XGM As Double
         Dim YGM As Double
-        Dim XM1, XC2, YM1, YP1, XR2, YR3 As Double
+        Dim XM1, XGR, YM1, YGR, XR1, YR1 As Double
         Try
         '
         If P_page <> 2 AndAlso P_page <> 3 Then
@@ -360,34 +360,34 @@ Public Class RPmp4barpio
                 ' ETAI.
                 XM1 = (SI(I) + GSII) * CST - ETAI * SNT + XGI
                 YM1 = (SI(I) + GSII) * SNT + ETAI * CST + YGI
-                XR2 = (SO(I) + GSIO) * CSO - ETAO * SNO + XGO
-                YR3 = (SO(I) + GSIO) * SNO + ETAO * CSO + YGO
-                XC2 = SO(I) * CSO + XGO
-                YP1 = SO(I) * SNO + YGO
+                XR1 = (SO(I) + GSIO) * CSO - ETAO * SNO + XGO
+                YR1 = (SO(I) + GSIO) * SNO + ETAO * CSO + YGO
+                XGR = SO(I) * CSO + XGO
+                YGR = SO(I) * SNO + YGO
                 '
                 NDPLOT = 4
                 XPLOT(1) = XGM
                 YPLOT(1) = YGM
                 XPLOT(2) = XM1
                 YPLOT(2) = YM1
-                XPLOT(3) = XR2
-                YPLOT(3) = YR3
-                XPLOT(4) = XC2
-                YPLOT(4) = YP1
+                XPLOT(3) = XR1
+                YPLOT(3) = YR1
+                XPLOT(4) = XGR
+                YPLOT(4) = YGR
                 NUMPEN = 1
                 '
                 SLINE(graph)
                 '
-                XPLOT(2) = XC2
-                YPLOT(2) = YP1
+                XPLOT(2) = XGR
+                YPLOT(2) = YGR
                 NDPLOT = 2
                 NUMPEN = 2
                 PCPLOT(graph)
                 '
                 XPLOT(1) = XM1
                 YPLOT(1) = YM1
-                XPLOT(2) = XR2
-                YPLOT(2) = YR3
+                XPLOT(2) = XR1
+                YPLOT(2) = YR1
                 NDPLOT = 2
                 NUMPEN = 1
                 CPLOT(graph)
@@ -458,34 +458,34 @@ Public Class RPmp4barpio
                 YGM = SI(I) * SNT + YGI
                 XM1 = (SI(I) + GSII) * CST - ETAI * SNT + XGI
                 YM1 = (SI(I) + GSII) * SNT + ETAI * CST + YGI
-                XR2 = (SO(I) + GSIO) * CSO - ETAO * SNO + XGO
-                YR3 = (SO(I) + GSIO) * SNO + ETAO * CSO + YGO
-                XC2 = SO(I) * CSO + XGO
-                YP1 = SO(I) * SNO + YGO
+                XR1 = (SO(I) + GSIO) * CSO - ETAO * SNO + XGO
+                YR1 = (SO(I) + GSIO) * SNO + ETAO * CSO + YGO
+                XGR = SO(I) * CSO + XGO
+                YGR = SO(I) * SNO + YGO
                 '
                 NDPLOT = 4
                 XPLOT(1) = XGM
                 YPLOT(1) = YGM
                 XPLOT(2) = XM1
                 YPLOT(2) = YM1
-                XPLOT(3) = XR2
-                YPLOT(3) = YR3
-                XPLOT(4) = XC2
-                YPLOT(4) = YP1
+                XPLOT(3) = XR1
+                YPLOT(3) = YR1
+                XPLOT(4) = XGR
+                YPLOT(4) = YGR
                 NUMPEN = 1
                 '
                 SLINE(graph)
                 '
-                XPLOT(2) = XC2
-                YPLOT(2) = YP1
+                XPLOT(2) = XGR
+                YPLOT(2) = YGR
                 NDPLOT = 2
                 NUMPEN = 2
                 PCPLOT(graph)
                 '
                 XPLOT(1) = XM1
                 YPLOT(1) = YM1
-                XPLOT(2) = XR2
-                YPLOT(2) = YR3
+                XPLOT(2) = XR1
+                YPLOT(2) = YR1
                 NDPLOT = 2
                 NUMPEN = 1
                 CPLOT(graph)
